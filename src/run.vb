@@ -7,6 +7,9 @@ Module run
     Public IsNewExcelVersion As Boolean
     Public axMap As Microsoft.Office.Tools.CustomTaskPane
     Public axLegend As Microsoft.Office.Tools.CustomTaskPane
+    ''' <summary>The map and legend of the pane pair created last.</summary>
+    Public xMap As DotSpatial.Controls.Map
+    Public xLeg As DotSpatial.Controls.Legend
     Public xTab As Microsoft.Office.Tools.Ribbon.RibbonTab
 
     ''' <summary>Set only when the licence server accepts a registration.</summary>

@@ -68,16 +68,16 @@ Public Class win_CreateBuffer
                     'okolo obecneho konveknehe obalu
 
                     'Konversia na rozhranie ivi
-                    Dim X As New List(Of GeoAPI.Geometries.Coordinate)
+                    Dim X As New List(Of NetTopologySuite.Geometries.Coordinate)
                     ' NetTopologySuite's ConvexHull takes GeoAPI coordinates, so every vertex is
                     ' copied across. Only X and Y are kept.
                     For i = 0 To fs.Features.Count - 1
                         For j = 0 To fs.Features(i).Coordinates.Count - 1
-                            X.Add(New GeoAPI.Geometries.Coordinate(fs.Features(i).Coordinates(j).X, fs.Features(i).Coordinates(j).Y))
+                            X.Add(New NetTopologySuite.Geometries.Coordinate(fs.Features(i).Coordinates(j).X, fs.Features(i).Coordinates(j).Y))
                         Next
                     Next
 
-                    Dim pm = New NetTopologySuite.Geometries.PrecisionModel(GeoAPI.Geometries.PrecisionModels.Floating)
+                    Dim pm = New NetTopologySuite.Geometries.PrecisionModel(NetTopologySuite.Geometries.PrecisionModels.Floating)
                     ' Floating precision with SRID 0. The projection comes from run.xMap, not from
                     ' the factory.
                     Dim gf = New NetTopologySuite.Geometries.GeometryFactory(pm, 0)

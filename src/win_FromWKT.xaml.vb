@@ -224,7 +224,7 @@ Public Class win_FromWKT
             'Naplnanie FS
             For i = 0 To DT.Rows.Count - 1
                 Dim wr As New NetTopologySuite.IO.WKTReader
-                Dim geom As GeoAPI.Geometries.IGeometry = wr.Read(DT.Rows(i)(cb_WKT.SelectedItem.ToString))
+                Dim geom As NetTopologySuite.Geometries.Geometry = wr.Read(DT.Rows(i)(cb_WKT.SelectedItem.ToString))
                 Dim gtype = geom.GeometryType.ToString
                 ' These names must use NetTopologySuite's exact casing, while the first pass
                 ' compares in lower case. Keep both lists of types in step.
