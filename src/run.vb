@@ -10,7 +10,10 @@ Module run
     ''' <summary>The map and legend of the pane pair created last.</summary>
     Public xMap As DotSpatial.Controls.Map
     Public xLeg As DotSpatial.Controls.Legend
+    Public conMap As cMap
+    Public conLegend As cLegend
     Public xTab As Microsoft.Office.Tools.Ribbon.RibbonTab
+    Public xwin As win
 
     ''' <summary>Set only when the licence server accepts a registration.</summary>
     Public isRegistered As Boolean = False

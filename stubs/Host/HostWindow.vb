@@ -48,7 +48,7 @@ Public Class HostWindow
 
     ''' <summary>A tab as a tool strip: each group's label, then its buttons and menus.</summary>
     Private Function MakeStrip(ribbonTab As RibbonTab) As ToolStrip
-        Dim strip As New ToolStrip With {.Dock = DockStyle.Top, .Text = ribbonTab.Label}
+        Dim strip As New ToolStrip With {.Dock = DockStyle.Top, .Text = ribbonTab.Label, .LayoutStyle = ToolStripLayoutStyle.Flow}
         strip.Items.Add(New ToolStripLabel(ribbonTab.Label) With {.Font = New Drawing.Font(strip.Font, Drawing.FontStyle.Bold)})
         For Each group In ribbonTab.Groups
             strip.Items.Add(New ToolStripSeparator)
