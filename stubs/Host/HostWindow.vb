@@ -12,7 +12,8 @@ Public Class HostWindow
     Public ReadOnly Ribbons As New List(Of RibbonBase)
     Private ReadOnly Strips As New List(Of ToolStrip)
 
-    Public Sub New()
+    ''' <summary>A host of the given version; versions before 15 have one window for all workbooks.</summary>
+    Public Sub New(Optional version As String = "16.0")
         Text = "Book1 - Spreadsheet"
         Width = 1100
         Height = 700
@@ -31,7 +32,7 @@ Public Class HostWindow
         Controls.Add(Sheet)
         Controls.Add(DockArea)
 
-        Application = New Microsoft.Office.Interop.Excel.Application("Book1", Sheet)
+        Application = New Microsoft.Office.Interop.Excel.Application("Book1", Sheet) With {.Version = version}
         Panes = New Microsoft.Office.Tools.CustomTaskPaneCollection(DockArea)
         AddIn = New PRIRIVAN.ThisAddIn(New Microsoft.Office.Tools.Excel.ApplicationFactory, New Services(Me))
         AddIn.OnStartup()
@@ -126,8 +127,8 @@ End Class
 
 Module Program
     <STAThread>
-    Sub Main()
+    Sub Main(args As String())
         System.Windows.Forms.Application.EnableVisualStyles()
-        System.Windows.Forms.Application.Run(New HostWindow)
+        System.Windows.Forms.Application.Run(New HostWindow(If(args.Length > 0, args(0), "16.0")))
     End Sub
 End Module
