@@ -110,10 +110,12 @@ Public Class JobTests
     <Fact>
     Public Sub SaveLayerWritesAShapefileThatAddLayerReadsBack()
         Click("Map")
+        AddLayer(MakeShapefile("other"))
         AddLayer(MakeShapefile("source"))
-        run.xLeg.SelectedIndex = 0
+        run.xLeg.SelectedIndex = 1
         Dim saved = IO.Path.Combine(Folder, "saved.shp")
-        Click("Save Layer", Modal.File(saved))
+        Dim seen = Click("Save Layer", Modal.File(saved))
+        Assert.Equal(1, seen.Count)
         For Each ext In {".shp", ".shx", ".dbf"}
             Assert.True(IO.File.Exists(IO.Path.ChangeExtension(saved, ext)), ext)
         Next

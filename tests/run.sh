@@ -9,7 +9,7 @@ fi
 dotnet build GisAddIn.sln -nologo -v q
 export MONO_IOMAP=all
 set +e
-xvfb-run -a -s "-screen 0 1280x800x24" mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
+xvfb-run -a -s "-screen 0 1280x800x24" mono "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
   tests/bin/Debug/net48/Tests.dll -noappdomain -parallel none | tee /tmp/gis-tests.log
 rc=${PIPESTATUS[0]}
 set -e

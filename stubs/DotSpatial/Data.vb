@@ -158,7 +158,10 @@ Namespace DotSpatial.Data
                     fs.DataTable.Columns.Add(field.Name, ColumnType(field.FieldType))
                 Next
                 While reader.Read()
-                    Dim f = fs.AddFeature(Geometry.FromNts(reader.Geometry))
+                    ' A shapefile keeps lines and polygons as multi-part shapes; one part is taken as it is.
+                    Dim g = reader.Geometry
+                    If TypeOf g Is NetTopologySuite.Geometries.GeometryCollection AndAlso g.NumGeometries = 1 Then g = g.GetGeometryN(0)
+                    Dim f = fs.AddFeature(Geometry.FromNts(g))
                     For Each field In reader.Fields
                         f.DataRow(field.Name) = If(field.Value, DBNull.Value)
                     Next
