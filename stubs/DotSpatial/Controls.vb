@@ -8,10 +8,6 @@ Namespace DotSpatial.Controls
     Public Enum FunctionMode
         None
         Pan
-        [Select]
-        ZoomIn
-        ZoomOut
-        Info
     End Enum
 
     Public Interface IMapLayer
@@ -66,36 +62,6 @@ Namespace DotSpatial.Controls
         End Sub
     End Class
 
-    Public Class MapRasterLayer
-        Inherits LegendItem
-        Implements IMapRasterLayer
-        Public Sub New(raster As IRaster)
-            DataSet = raster
-            LegendText = raster.Name
-        End Sub
-        Public ReadOnly Property DataSet As IRaster Implements IMapRasterLayer.DataSet
-        Private ReadOnly Property LayerDataSet As IDataSet Implements ILayer.DataSet
-            Get
-                Return DataSet
-            End Get
-        End Property
-        Public ReadOnly Property NumRows As Integer Implements IMapRasterLayer.NumRows
-            Get
-                Return DataSet.NumRows
-            End Get
-        End Property
-        Public ReadOnly Property NumColumns As Integer Implements IMapRasterLayer.NumColumns
-            Get
-                Return DataSet.NumColumns
-            End Get
-        End Property
-        Public ReadOnly Property NoDataValue As Double Implements IMapRasterLayer.NoDataValue
-            Get
-                Return DataSet.NoDataValue
-            End Get
-        End Property
-    End Class
-
     ''' <summary>The map's layers, in drawing order.</summary>
     Public Class MapLayerCollection
         Inherits System.Collections.ObjectModel.Collection(Of IMapLayer)
@@ -112,12 +78,6 @@ Namespace DotSpatial.Controls
                 Case Else
                     layer = New MapPolygonLayer(fs)
             End Select
-            Add(layer)
-            Return layer
-        End Function
-
-        Public Overloads Function Add(raster As IRaster) As IMapRasterLayer
-            Dim layer As New MapRasterLayer(raster)
             Add(layer)
             Return layer
         End Function

@@ -1,6 +1,6 @@
 ' Stand-in for the map library's data model (namespace DotSpatial.Data): feature sets with an
 ' attribute table of one row a feature, read from and saved to shapefiles through
-' NetTopologySuite.IO.Esri.Shapefile, and rasters kept as plain values.
+' NetTopologySuite.IO.Esri.Shapefile, and the raster members that the dialogs read.
 Imports DotSpatial.Topology
 Imports NetTopologySuite.IO.Esri
 
@@ -241,33 +241,4 @@ Namespace DotSpatial.Data
         Function CellToProj(index As RcIndex) As Coordinate
     End Interface
 
-    ''' <summary>A grid of values kept in memory, with its lower left corner and cell size.</summary>
-    Public Class Raster
-        Inherits DataSet
-        Implements IRaster
-        Public Sub New(values As Double(,), x As Double, y As Double, cellSize As Double, noDataValue As Double)
-            Me.Value = values
-            Me.X = x
-            Me.Y = y
-            Me.CellSize = cellSize
-            Me.NoDataValue = noDataValue
-        End Sub
-        Private ReadOnly X, Y, CellSize As Double
-        Public ReadOnly Property Value As Double(,) Implements IRaster.Value
-        Public ReadOnly Property NoDataValue As Double Implements IRaster.NoDataValue
-        Public ReadOnly Property NumRows As Integer Implements IRaster.NumRows
-            Get
-                Return Value.GetLength(0)
-            End Get
-        End Property
-        Public ReadOnly Property NumColumns As Integer Implements IRaster.NumColumns
-            Get
-                Return Value.GetLength(1)
-            End Get
-        End Property
-        ''' <summary>The centre of a cell; row 0 is the top row.</summary>
-        Public Function CellToProj(index As RcIndex) As Coordinate Implements IRaster.CellToProj
-            Return New Coordinate(X + (index.Column + 0.5) * CellSize, Y + (NumRows - index.Row - 0.5) * CellSize)
-        End Function
-    End Class
 End Namespace

@@ -179,7 +179,6 @@ Namespace DotSpatial.Symbology
             Me.Symbolizer = symbolizer
         End Sub
         Public ReadOnly Property Symbolizer As FeatureSymbolizer
-        Public Property LegendText As String
         Public Function GetColor() As Color
             Return Symbolizer.GetFillColor()
         End Function
@@ -195,8 +194,6 @@ Namespace DotSpatial.Symbology
     ''' <summary>How one feature is drawn: its category.</summary>
     Public Class FastDrawnState
         Public Property Category As FeatureCategory
-        Public Property Selected As Boolean
-        Public Property Visible As Boolean = True
     End Class
 
     Public Interface IFeatureLayer

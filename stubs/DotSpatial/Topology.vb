@@ -73,11 +73,6 @@ Namespace DotSpatial.Topology
                 Return ToCoordinates(ToNts().Coordinates)
             End Get
         End Property
-        Public ReadOnly Property Coordinate As Coordinate
-            Get
-                Return Coordinates.FirstOrDefault()
-            End Get
-        End Property
         Public ReadOnly Property NumGeometries As Integer Implements IBasicGeometry.NumGeometries
             Get
                 Return ToNts().NumGeometries

@@ -8,14 +8,10 @@ Namespace Microsoft.Office.Tools
         End Sub
         Protected ReadOnly Property ServiceProvider As IServiceProvider
         Public Event Startup As EventHandler
-        Public Event Shutdown As EventHandler
 
         ''' <summary>Called by the host when it loads the add-in.</summary>
         Public Sub OnStartup()
             RaiseEvent Startup(Me, EventArgs.Empty)
-        End Sub
-        Public Sub OnShutdown()
-            RaiseEvent Shutdown(Me, EventArgs.Empty)
         End Sub
 
         ''' <summary>The host asks the add-in for its ribbons; the add-in makes them.</summary>
