@@ -69,7 +69,7 @@ Public Class win_CreateBuffer
 
                     'Konversia na rozhranie ivi
                     Dim X As New List(Of NetTopologySuite.Geometries.Coordinate)
-                    ' NetTopologySuite's ConvexHull takes GeoAPI coordinates, so every vertex is
+                    ' NetTopologySuite's ConvexHull takes its own coordinates, so every vertex is
                     ' copied across. Only X and Y are kept.
                     For i = 0 To fs.Features.Count - 1
                         For j = 0 To fs.Features(i).Coordinates.Count - 1

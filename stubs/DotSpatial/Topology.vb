@@ -96,6 +96,10 @@ Namespace DotSpatial.Topology
         Public Function Buffer(distance As Double) As IGeometry Implements IGeometry.Buffer
             Return FromNts(ToNts().Buffer(distance))
         End Function
+        ''' <summary>The geometry as well-known text.</summary>
+        Public Overrides Function ToString() As String
+            Return ToNts().AsText()
+        End Function
         Public Function Intersects(other As Geometry) As Boolean
             Return ToNts().Intersects(other.ToNts())
         End Function
