@@ -79,10 +79,11 @@ Public Class win_UpdateExcelTable
     ''' </summary>
     Friend Shared Function Aktualizuj(rows() As String, tableKey As Integer, fs As DotSpatial.Data.IFeatureSet, layerKey As String, used As List(Of String)) As String
         Dim header As New List(Of String)(rows(0).Split(vbTab))
-        Dim target = used.Select(Function(c) If(header.Contains(c), header.IndexOf(c), header.Count + used.IndexOf(c))).ToList
-        Dim width = header.Count + used.Where(Function(c) Not header.Contains(c)).Count
+        Dim added = used.Where(Function(c) Not header.Contains(c)).ToList
+        Dim target = used.Select(Function(c) If(header.Contains(c), header.IndexOf(c), header.Count + added.IndexOf(c))).ToList
+        Dim width = header.Count + added.Count
         Dim sb As New System.Text.StringBuilder
-        sb.Append(String.Join(vbTab, header.Concat(used.Where(Function(c) Not header.Contains(c)))) & vbCrLf)
+        sb.Append(String.Join(vbTab, header.Concat(added)) & vbCrLf)
         For i = 1 To rows.Count - 2
             Dim cells As New List(Of String)(rows(i).Trim(vbLf).Split(vbTab))
             Do While cells.Count < width
