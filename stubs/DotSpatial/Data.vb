@@ -183,12 +183,12 @@ Namespace DotSpatial.Data
         ''' <summary>Writes the features and their attributes as a shapefile (.shp, .shx, .dbf).</summary>
         Public Sub SaveAs(fileName As String, overwrite As Boolean) Implements IFeatureSet.SaveAs
             If Not overwrite AndAlso System.IO.File.Exists(fileName) Then Throw New System.IO.IOException("File exists: " & fileName)
-            Dim fields = GetColumns().Select(Function(c) Dbf.Fields.DbfField.Create(c.ColumnName, If(c.DataType Is GetType(Integer) OrElse c.DataType Is GetType(Single), GetType(Double), c.DataType))).ToArray()
-            Dim shapeType = Select1(FeatureType)
-            Using writer = Shapefile.OpenWrite(fileName, New Shapefiles.Writers.ShapefileWriterOptions(shapeType, fields))
+            Dim columns = GetColumns()
+            Dim fields = columns.Select(Function(c) Dbf.Fields.DbfField.Create(c.ColumnName, If(c.DataType Is GetType(Integer) OrElse c.DataType Is GetType(Single), GetType(Double), c.DataType))).ToArray()
+            Using writer = Shapefile.OpenWrite(fileName, New Shapefiles.Writers.ShapefileWriterOptions(ShapeTypeOf(FeatureType), fields))
                 For Each f In Features
                     writer.Geometry = CType(f.BasicGeometry, Geometry).ToNts()
-                    For Each c In GetColumns()
+                    For Each c In columns
                         writer.Fields(c.ColumnName).Value = If(IsDBNull(f.DataRow(c)), Nothing, f.DataRow(c))
                     Next
                     writer.Write()
@@ -197,7 +197,7 @@ Namespace DotSpatial.Data
             Filename = fileName
         End Sub
 
-        Private Shared Function Select1(type As FeatureType) As ShapeType
+        Private Shared Function ShapeTypeOf(type As FeatureType) As ShapeType
             Select Case type
                 Case FeatureType.Point : Return ShapeType.Point
                 Case FeatureType.MultiPoint : Return ShapeType.MultiPoint

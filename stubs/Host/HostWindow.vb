@@ -10,7 +10,6 @@ Public Class HostWindow
     Public ReadOnly Panes As Microsoft.Office.Tools.CustomTaskPaneCollection
     Public ReadOnly AddIn As PRIRIVAN.ThisAddIn
     Public ReadOnly Ribbons As New List(Of RibbonBase)
-    Private ReadOnly Strips As New List(Of ToolStrip)
 
     ''' <summary>A host of the given version; versions before 15 have one window for all workbooks.</summary>
     Public Sub New(Optional version As String = "16.0")
@@ -39,9 +38,7 @@ Public Class HostWindow
         For Each ribbon As RibbonBase In AddIn.GetRibbons()
             Ribbons.Add(ribbon)
             For Each ribbonTab In ribbon.Tabs
-                Dim strip = MakeStrip(ribbonTab)
-                Strips.Add(strip)
-                Controls.Add(strip)
+                Controls.Add(MakeStrip(ribbonTab))
             Next
             ribbon.OnLoad()
         Next
