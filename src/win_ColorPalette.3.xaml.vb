@@ -24,6 +24,8 @@ Partial Public Class win_ColorPalette
         layoutPanel.Children.Add(cb_Layer)
 
         Dim paletteTree As New System.Windows.Controls.TreeView()
+        ' A fixed height makes the tree scroll, so that the boxes below it and OK stay in the window.
+        paletteTree.Height = 250
         ' One item for each palette that GetColors knows; its Tag is the palette's name.
         For Each paletteName In {"seqYlGn", "seqYlGnBu", "seqGnBu", "seqBuGn", "seqPuBuGn", "seqPuBu", "seqBuPu", "seqRdPu", "seqPuRd", "seqOrRd", "seqYlOrRd", "seqYlOrBr", "seqPurples", "seqBlues", "seqGreens", "seqOranges", "seqReds", "seqGreys", "divPuOr", "divBrBG", "divPRGn", "divPiYG", "divRdBu", "divRdGy", "divRdYlBu", "divSpectral", "divRdYlGn", "qualAccent", "qualDark2", "qualPaired", "qualPastel1", "qualPastel2", "qualSet1", "qualSet2", "qualSet3", "cool", "copper", "gebco", "globe", "gray", "haxby", "hot", "jet", "no_green", "ocean", "polar", "rainbow", "red2green", "relief", "sealand", "seis", "split", "topo", "wysiwyg"}
             paletteTree.Items.Add(New System.Windows.Controls.TreeViewItem With {.Header = paletteName, .Tag = paletteName})

@@ -97,7 +97,7 @@ Public Class win_CreateBuffer
                     Cordinates.AddRange(DotSpatial.Data.FeatureExt.Buffer(fst.Features(0), CDbl(txt_BufferDistance.Text)).Coordinates)
                     If Cordinates.Count > 0 Then
                         Dim b As New DotSpatial.Topology.Polygon(Cordinates)
-                        Dim k = bufferFeatureSet.AddFeature(b.Buffer(CDbl(txt_BufferDistance.Text)))
+                        Dim k = bufferFeatureSet.AddFeature(b)
 
                     End If
 

@@ -312,7 +312,7 @@ Partial Public Class win_ExportToKML
                         doc.Append("" & vbCrLf & "<Point>")
                         ' Coordinates are longitude (X), latitude (Y), altitude. The replace turns
                         ' a culture decimal comma into a dot, so 14,5 becomes 14.5.
-                        doc.Append("" & vbCrLf & "<coordinates>" & fs.Features(i).BasicGeometry.Coordinates(0).X.ToString.Replace(",", ".") & "," & fs.Features(i).BasicGeometry.Coordinates(0).Y.ToString.Replace(",", ".") & "," & 0 & "</coordinates>" & Chr(34))
+                        doc.Append("" & vbCrLf & "<coordinates>" & fs.Features(i).BasicGeometry.Coordinates(0).X.ToString.Replace(",", ".") & "," & fs.Features(i).BasicGeometry.Coordinates(0).Y.ToString.Replace(",", ".") & "," & 0 & "</coordinates>")
                         doc.Append("" & vbCrLf & "</Point>")
                         doc.Append("" & vbCrLf & "</Placemark>")
                     Next
@@ -374,7 +374,7 @@ Partial Public Class win_ExportToKML
                         doc.Append("" & vbCrLf & "<LineString>")
                         doc.Append("" & vbCrLf & "<extrude>1</extrude>")
                         doc.Append("" & vbCrLf & "<altitudeMode>clampToGround</altitudeMode>")
-                        doc.Append("" & vbCrLf & "<tessellate>1</tessellate>)")
+                        doc.Append("" & vbCrLf & "<tessellate>1</tessellate>")
                         doc.Append("" & vbCrLf & "<coordinates>")
 
                         For iCord = 0 To fs.Features(i).Coordinates.Count - 1

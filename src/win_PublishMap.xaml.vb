@@ -112,7 +112,6 @@ Public Class win_PublishMap
                         If run.xMap.Layers(i).IsVisible = True Then
                             fs = Nothing
                             Dim LayerName As String = run.xMap.Layers(i).LegendText.Replace(" ", "_")
-                            Colinterar.Add(LayerName)
                             Dim myPoint() As IMapPointLayer = run.xMap.GetPointLayers
                             For Each Point As IMapPointLayer In myPoint
                                 If Point.LegendText.ToString.Replace(" ", "_") = LayerName Then
@@ -141,6 +140,7 @@ Public Class win_PublishMap
                                 End If
                             Next
                             If IsNothing(fs) = False Then
+                                Colinterar.Add(LayerName)
                                 sb.AppendLine("var " & LayerName & " = L.layerGroup();")
                                 For j As Integer = 0 To fs.Features.Count - 1
                                     If run.isRegistered = False Then
