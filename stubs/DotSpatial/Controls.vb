@@ -1,6 +1,7 @@
 ' Stand-in for the map library's controls (namespace DotSpatial.Controls): the map, which keeps its
-' layers and projection but draws nothing, the legend, which lists the layers and selects one, the
-' map layers, and the tool strip with the functions "Add Data" and "Attribute Table".
+' layers and projection but draws nothing, the legend, which lists the layers, selects one and makes
+' a feature layer's categories from a column (context menu "Categories"), the map layers (feature
+' and raster), and the tool strip with the functions "Add Data" and "Attribute Table".
 Imports DotSpatial.Data
 Imports DotSpatial.Symbology
 
@@ -60,6 +61,37 @@ Namespace DotSpatial.Controls
         Public Sub New(fs As IFeatureSet)
             MyBase.New(fs, New PolygonSymbolizer)
         End Sub
+    End Class
+
+    ''' <summary>A layer that shows a raster.</summary>
+    Public Class MapRasterLayer
+        Inherits LegendItem
+        Implements IMapRasterLayer
+        Public Sub New(raster As IRaster)
+            DataSet = raster
+            LegendText = raster.Name
+        End Sub
+        Public ReadOnly Property DataSet As IRaster Implements IMapRasterLayer.DataSet
+        Private ReadOnly Property LayerDataSet As IDataSet Implements ILayer.DataSet
+            Get
+                Return DataSet
+            End Get
+        End Property
+        Public ReadOnly Property NumRows As Integer Implements IMapRasterLayer.NumRows
+            Get
+                Return DataSet.NumRows
+            End Get
+        End Property
+        Public ReadOnly Property NumColumns As Integer Implements IMapRasterLayer.NumColumns
+            Get
+                Return DataSet.NumColumns
+            End Get
+        End Property
+        Public ReadOnly Property NoDataValue As Double Implements IMapRasterLayer.NoDataValue
+            Get
+                Return DataSet.NoDataValue
+            End Get
+        End Property
     End Class
 
     ''' <summary>The map's layers, in drawing order.</summary>
@@ -159,6 +191,32 @@ Namespace DotSpatial.Controls
     Public Class Legend
         Inherits System.Windows.Forms.ListBox
 
+        Public Sub New()
+            ContextMenuStrip = New System.Windows.Forms.ContextMenuStrip
+            AddHandler ContextMenuStrip.Opening, AddressOf MenuOpening
+        End Sub
+
+        ''' <summary>A right click selects the layer under the mouse, as a left click does.</summary>
+        Protected Overrides Sub OnMouseDown(e As System.Windows.Forms.MouseEventArgs)
+            If e.Button = System.Windows.Forms.MouseButtons.Right Then SelectedIndex = IndexFromPoint(e.Location)
+            MyBase.OnMouseDown(e)
+        End Sub
+
+        ''' <summary>On a feature layer, offers "Categories" with the layer's columns; choosing one
+        ''' gives the layer a category for each value of that column.</summary>
+        Private Sub MenuOpening(sender As Object, e As System.ComponentModel.CancelEventArgs)
+            Dim layer = TryCast(SelectedItem, FeatureLayer)
+            e.Cancel = layer Is Nothing
+            If e.Cancel Then Return
+            Dim categories As New System.Windows.Forms.ToolStripMenuItem("Categories")
+            For Each column In layer.DataSet.GetColumns()
+                Dim name = column.ColumnName
+                categories.DropDownItems.Add(name, Nothing, Sub() layer.CategorizeBy(name))
+            Next
+            ContextMenuStrip.Items.Clear()
+            ContextMenuStrip.Items.Add(categories)
+        End Sub
+
         Friend Sub ShowLayers(layers As IEnumerable(Of IMapLayer))
             Dim chosen = SelectedItem
             Items.Clear()
@@ -201,15 +259,21 @@ Namespace DotSpatial.Controls
             Items.Add(New System.Windows.Forms.ToolStripButton("Attribute Table", Nothing, AddressOf AttributeTable, "Attribute Table"))
         End Sub
 
-        ''' <summary>Opens the shapefile chosen in a file dialog as a new layer.</summary>
+        ''' <summary>Opens the shapefile or ESRI ASCII grid chosen in a file dialog as a new layer.</summary>
         Private Sub AddData(sender As Object, e As EventArgs)
             Using dialog As New System.Windows.Forms.OpenFileDialog
-                dialog.Filter = "Shapefiles (*.shp)|*.shp|All files (*.*)|*.*"
+                dialog.Filter = "Shapefiles and ASCII grids (*.shp, *.asc)|*.shp;*.asc|All files (*.*)|*.*"
                 dialog.CheckFileExists = True
                 If dialog.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Return
                 Try
-                    Dim fs = FeatureSet.Open(dialog.FileName)
-                    Map.Layers.Add(fs).LegendText = System.IO.Path.GetFileNameWithoutExtension(dialog.FileName)
+                    Dim layer As IMapLayer
+                    If System.IO.Path.GetExtension(dialog.FileName).ToLower() = ".asc" Then
+                        layer = New MapRasterLayer(Raster.OpenAsc(dialog.FileName))
+                        Map.Layers.Add(layer)
+                    Else
+                        layer = Map.Layers.Add(FeatureSet.Open(dialog.FileName))
+                    End If
+                    layer.LegendText = System.IO.Path.GetFileNameWithoutExtension(dialog.FileName)
                 Catch ex As Exception
                     System.Windows.Forms.MessageBox.Show(ex.Message, "Add Data", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                 End Try

@@ -1,6 +1,6 @@
 ' Stand-in for the map library's data model (namespace DotSpatial.Data): feature sets with an
 ' attribute table of one row a feature, read from and saved to shapefiles through
-' NetTopologySuite.IO.Esri.Shapefile, and the raster members that the dialogs read.
+' NetTopologySuite.IO.Esri.Shapefile, and rasters read from ESRI ASCII grids.
 Imports DotSpatial.Topology
 Imports NetTopologySuite.IO.Esri
 
@@ -240,5 +240,53 @@ Namespace DotSpatial.Data
         ReadOnly Property Value As Double(,)
         Function CellToProj(index As RcIndex) As Coordinate
     End Interface
+
+    ''' <summary>A grid of values read from an ESRI ASCII grid (.asc); row 0 is the northernmost.</summary>
+    Public Class Raster
+        Inherits DataSet
+        Implements IRaster
+        Private XllCorner, YllCorner, CellSize As Double
+
+        Public ReadOnly Property NumRows As Integer Implements IRaster.NumRows
+        Public ReadOnly Property NumColumns As Integer Implements IRaster.NumColumns
+        Public ReadOnly Property NoDataValue As Double = -9999 Implements IRaster.NoDataValue
+        Public ReadOnly Property Value As Double(,) Implements IRaster.Value
+
+        ''' <summary>Reads the header (ncols, nrows, xllcorner or xllcenter, yllcorner or yllcenter,
+        ''' cellsize, optional NODATA_value), then the values row by row.</summary>
+        Public Shared Function OpenAsc(fileName As String) As Raster
+            Dim words = System.IO.File.ReadAllText(fileName).Split(New Char() {" "c, vbTab(0), vbCr(0), vbLf(0)}, StringSplitOptions.RemoveEmptyEntries)
+            Dim header As New Dictionary(Of String, Double)(StringComparer.OrdinalIgnoreCase)
+            Dim i = 0
+            While Char.IsLetter(words(i)(0))
+                header(words(i)) = Number(words(i + 1))
+                i += 2
+            End While
+            Dim r As New Raster With {.Filename = fileName, .Name = System.IO.Path.GetFileNameWithoutExtension(fileName)}
+            r._NumColumns = CInt(header("ncols"))
+            r._NumRows = CInt(header("nrows"))
+            r.CellSize = header("cellsize")
+            r.XllCorner = If(header.ContainsKey("xllcorner"), header("xllcorner"), header("xllcenter") - r.CellSize / 2)
+            r.YllCorner = If(header.ContainsKey("yllcorner"), header("yllcorner"), header("yllcenter") - r.CellSize / 2)
+            If header.ContainsKey("NODATA_value") Then r._NoDataValue = header("NODATA_value")
+            r._Value = New Double(r.NumRows - 1, r.NumColumns - 1) {}
+            For row = 0 To r.NumRows - 1
+                For col = 0 To r.NumColumns - 1
+                    r._Value(row, col) = Number(words(i))
+                    i += 1
+                Next
+            Next
+            Return r
+        End Function
+
+        Private Shared Function Number(text As String) As Double
+            Return Double.Parse(text, Globalization.CultureInfo.InvariantCulture)
+        End Function
+
+        ''' <summary>The centre of a cell.</summary>
+        Public Function CellToProj(index As RcIndex) As Coordinate Implements IRaster.CellToProj
+            Return New Coordinate(XllCorner + (index.Column + 0.5) * CellSize, YllCorner + (NumRows - index.Row - 0.5) * CellSize)
+        End Function
+    End Class
 
 End Namespace

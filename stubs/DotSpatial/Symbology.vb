@@ -210,6 +210,7 @@ Namespace DotSpatial.Symbology
         Public Sub New(dataSet As DotSpatial.Data.IFeatureSet, symbolizer As FeatureSymbolizer)
             Me.DataSet = dataSet
             Symbology.Categories.Add(New FeatureCategory(symbolizer))
+            SymbolizerKind = symbolizer.GetType()
             LegendText = dataSet.Name
         End Sub
         Public ReadOnly Property DataSet As DotSpatial.Data.IFeatureSet Implements IFeatureLayer.DataSet
@@ -219,12 +220,33 @@ Namespace DotSpatial.Symbology
             End Get
         End Property
         Public ReadOnly Property Symbology As New FeatureScheme Implements IFeatureLayer.Symbology
-        ''' <summary>One state for each feature, in the first category.</summary>
+        Private ReadOnly SymbolizerKind As Type
+        Private States As List(Of FastDrawnState)
+        ''' <summary>Each feature's state: the category of its value, or the first category.</summary>
         Public ReadOnly Property DrawnStates As List(Of FastDrawnState) Implements IFeatureLayer.DrawnStates
             Get
-                Dim first = Symbology.Categories.FirstOrDefault()
-                Return DataSet.Features.Select(Function(f) New FastDrawnState With {.Category = first}).ToList()
+                If States Is Nothing Then
+                    Dim first = Symbology.Categories.FirstOrDefault()
+                    States = DataSet.Features.Select(Function(f) New FastDrawnState With {.Category = first}).ToList()
+                End If
+                Return States
             End Get
         End Property
+
+        ''' <summary>Gives the layer one category, with a new symbolizer of its kind, for each
+        ''' distinct value of a column, and each feature the category of its value.</summary>
+        Friend Sub CategorizeBy(column As String)
+            Dim byValue As New Dictionary(Of String, FeatureCategory)
+            Symbology.Categories.Clear()
+            States = New List(Of FastDrawnState)
+            For Each f In DataSet.Features
+                Dim value = f.DataRow(column).ToString()
+                If Not byValue.ContainsKey(value) Then
+                    byValue(value) = New FeatureCategory(CType(Activator.CreateInstance(SymbolizerKind), FeatureSymbolizer))
+                    Symbology.Categories.Add(byValue(value))
+                End If
+                States.Add(New FastDrawnState With {.Category = byValue(value)})
+            Next
+        End Sub
     End Class
 End Namespace
