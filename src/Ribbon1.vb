@@ -24,6 +24,11 @@ Public Class Ribbon1
                             tempFound = True
                             ctp.DockPosition = MsoCTPDockPosition.msoCTPDockPositionRight
                             ctp.Visible = True
+                            ' The jobs act on the map and legend of the workbook shown last.
+                            run.conMap = ctp.Control
+                            run.xMap = run.conMap.Map1
+                            run.xLeg = run.xMap.Legend
+                            run.conLegend = run.xLeg.Parent
                             Exit For
                         End If
                     Next
@@ -58,8 +63,8 @@ Public Class Ribbon1
                     ' copies this projection onto its layers.
                     run.xMap.Projection = DotSpatial.Projections.KnownCoordinateSystems.Geographic.World.WGS1984
 
-                    ' Only this branch assigns run.xMap, run.xLeg, run.conMap and run.conLegend.
-                    ' Showing an existing pane leaves them pointing at the pair created last.
+                    ' Showing an existing pane points run.xMap, run.xLeg, run.conMap and
+                    ' run.conLegend at its workbook's pair again.
                     run.conMap = tempmap
                     run.conLegend = templeg
 
@@ -71,7 +76,7 @@ Public Class Ribbon1
                     run.axMap.DockPosition = Microsoft.Office.Core.MsoCTPDockPosition.msoCTPDockPositionRight
                     run.axMap.Visible = True
                 Catch ex As Exception
-
+                    MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
         End If
@@ -102,6 +107,10 @@ Public Class Ribbon1
                             tempFound = True
                             ctp.DockPosition = MsoCTPDockPosition.msoCTPDockPositionRight
                             ctp.Visible = True
+                            run.conLegend = ctp.Control
+                            run.xLeg = run.conLegend.Legend1
+                            run.conMap = run.thA.CustomTaskPanes.Cast(Of Microsoft.Office.Tools.CustomTaskPane).First(Function(p) p.Control.Tag = ctp.Control.Tag And TypeOf p.Control Is cMap).Control
+                            run.xMap = run.conMap.Map1
                             Exit For
                         End If
                     Next
@@ -140,15 +149,15 @@ Public Class Ribbon1
                     run.axLegend.DockPosition = Microsoft.Office.Core.MsoCTPDockPosition.msoCTPDockPositionRight
                     run.axLegend.Visible = True
                 Catch ex As Exception
-
+                    MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
         End If
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles Button3.Click
-        ' Requires run.conMap to be set. In the newer-version path that happens only when a pane
-        ' pair is first created.
+        ' Requires run.conMap to be set. In the newer-version path that happens when a pane is
+        ' first created or shown again.
         run.conMap.ZavolajFunkciu("Add Data")
 
 
@@ -432,7 +441,7 @@ Public Class Ribbon1
                     End If
                     waipoints.Add(tempWP)
                 Next
-                If Not IsNothing(waipoints) Then
+                If waipoints.Count > 0 Then
                     Dim tempFS As New DotSpatial.Data.FeatureSet(DotSpatial.Topology.FeatureType.Point)
                     tempFS.Projection = run.xMap.Projection
                     ' Columns are added in the order that the DataRow indexes 0 to 7 below rely
@@ -447,10 +456,10 @@ Public Class Ribbon1
                     tempFS.DataTable.Columns.Add(New DataColumn("sym", GetType(String)))
                     For i = 0 To waipoints.Count - 1
                         Dim p As New DotSpatial.Topology.Point
-                        ' X is longitude and Y latitude. The strings are converted to numbers on
-                        ' assignment.
-                        p.X = waipoints(i).lon
-                        p.Y = waipoints(i).lat
+                        ' X is longitude and Y latitude. The strings are read as numbers with a
+                        ' dot as the decimal separator, whatever the culture.
+                        p.X = Double.Parse(waipoints(i).lon, Globalization.CultureInfo.InvariantCulture)
+                        p.Y = Double.Parse(waipoints(i).lat, Globalization.CultureInfo.InvariantCulture)
                         Dim f = tempFS.AddFeature(p)
                         f.DataRow(0) = waipoints(i).lat
                         f.DataRow(1) = waipoints(i).lon
@@ -498,7 +507,7 @@ Public Class Ribbon1
                         trackpoints.Add(tempP)
                     Next
                 Next
-                If Not IsNothing(trackpoints) Then
+                If trackpoints.Count > 0 Then
                     Dim tempFS As New DotSpatial.Data.FeatureSet(DotSpatial.Topology.FeatureType.Point)
                     tempFS.Projection = run.xMap.Projection
                     ' Five columns here, matched by the DataRow indexes 0 to 4 below.
@@ -509,8 +518,8 @@ Public Class Ribbon1
                     tempFS.DataTable.Columns.Add(New DataColumn("time", GetType(String)))
                     For i = 0 To trackpoints.Count - 1
                         Dim p As New DotSpatial.Topology.Point
-                        p.X = trackpoints(i).lon
-                        p.Y = trackpoints(i).lat
+                        p.X = Double.Parse(trackpoints(i).lon, Globalization.CultureInfo.InvariantCulture)
+                        p.Y = Double.Parse(trackpoints(i).lat, Globalization.CultureInfo.InvariantCulture)
                         Dim f = tempFS.AddFeature(p)
                         f.DataRow(0) = trackpoints(i).lat
                         f.DataRow(1) = trackpoints(i).lon

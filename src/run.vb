@@ -7,7 +7,7 @@ Module run
     Public IsNewExcelVersion As Boolean
     Public axMap As Microsoft.Office.Tools.CustomTaskPane
     Public axLegend As Microsoft.Office.Tools.CustomTaskPane
-    ''' <summary>The map and legend of the pane pair created last.</summary>
+    ''' <summary>The map and legend of the pane pair created or shown last.</summary>
     Public xMap As DotSpatial.Controls.Map
     Public xLeg As DotSpatial.Controls.Legend
     Public conMap As cMap

@@ -5,6 +5,7 @@ Public Class JobTests
     Implements IDisposable
 
     Private ReadOnly Host As New Host.HostWindow
+    Private ReadOnly Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
     ''' <summary>One folder for the whole run: the file dialog hangs when the folder it last showed is deleted.</summary>
     Private Shared ReadOnly Folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "gis-tests-" & Guid.NewGuid().ToString("N"))).FullName
 
@@ -17,6 +18,7 @@ Public Class JobTests
             f.Close()
         Next
         Host.Dispose()
+        Threading.Thread.CurrentThread.CurrentCulture = Culture
     End Sub
 
     Private Function Click(label As String, ParamArray answers() As Action(Of Form)) As List(Of String)
@@ -66,6 +68,26 @@ Public Class JobTests
         Assert.Same(map, run.conMap)
         Assert.True(run.axLegend.Visible)
         Assert.True(Host.DockArea.Controls.Contains(run.conLegend))
+    End Sub
+
+    <Fact>
+    Public Sub MapAndLegendOfAnEarlierWorkbookBecomeTheOnesTheJobsUse()
+        Click("Map")
+        Dim first = run.conMap
+        Host.Application.ActiveWorkbook.Name = "Book2"
+        Click("Map")
+        Dim second = run.conMap
+        Host.Application.ActiveWorkbook.Name = "Book1"
+        Click("Legend")
+        Assert.Same(first.Map1, run.xMap)
+        Assert.Same(run.xLeg, run.conLegend.Legend1)
+        Assert.Same(run.xLeg, run.xMap.Legend)
+        Host.Application.ActiveWorkbook.Name = "Book2"
+        Click("Map")
+        Assert.Same(second.Map1, run.xMap)
+        Assert.Same(run.xLeg, run.conLegend.Legend1)
+        Assert.Same(run.xLeg, run.xMap.Legend)
+        Assert.Equal(4, Host.Panes.Count)
     End Sub
 
     <Fact>
@@ -136,7 +158,8 @@ Public Class JobTests
     End Function
 
     <Fact>
-    Public Sub ImportFromGpxMakesWaypointAndTrackpointLayers()
+    Public Sub ImportFromGpxMakesWaypointAndTrackpointLayersInAnyCulture()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
         Click("Map")
         Dim path = WriteGpx("hike",
             "<wpt lat=""48.1"" lon=""17.2""><ele>140</ele><name>Start</name><sym>Flag</sym></wpt>" &
@@ -155,6 +178,13 @@ Public Class JobTests
         Assert.Equal({"Ridge", "Ridge", "1"}, trk.DataTable.Rows.Cast(Of DataRow).Select(Function(r) r("name")))
         Assert.Equal("2026-05-01T08:00:00Z", trk.DataTable.Rows(0)("time"))
         Assert.Equal(48.4, trk.Features(1).Coordinates(0).Y, 6)
+    End Sub
+
+    <Fact>
+    Public Sub ImportFromGpxWithOnlyTracksAddsOnlyTheTrackpointLayer()
+        Click("Map")
+        Click("Import from GPX", Modal.File(WriteGpx("tracks", "<trk><trkseg><trkpt lat=""48.5"" lon=""17.6""/></trkseg></trk>")))
+        Assert.Equal({"tracks_trackpoints"}, run.xMap.Layers.Cast(Of DotSpatial.Symbology.ILegendItem).Select(Function(l) l.LegendText))
     End Sub
 
     <Fact>
