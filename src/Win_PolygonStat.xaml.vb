@@ -301,7 +301,7 @@ Partial Public Class win_PolygonStat
                                 'if some feature has intersection, check coordinates (created from intersection)
                                 If coordinates.Count > 0 Then
 
-                                    Dim getValue As Object
+                                    Dim getValue As Object = Nothing
 
                                     'get value from coordinates for processing
                                     If cb_StatMode.SelectedIndex = 0 Then
@@ -326,12 +326,13 @@ Partial Public Class win_PolygonStat
                                                 ' map units.
                                                 Dim templayer As New FeatureSet(FeatureType.Line)
                                                 templayer.Projection = run.xMap.Projection
-                                                Dim templine As LineString = New LineString(coordinates)
+                                                Dim templine As IGeometry = myfeatureProcLayer.Features(f_proc).Intersection(myfeatureLayer.Features(f)).BasicGeometry
 
                                                 Dim tempFeature As IFeature = templayer.AddFeature(templine)
 
                                                 ' A line needs at least two coordinates to have a
-                                                ' length. For example, (0,0) to (3,4) gives 5.
+                                                ' length. For example, (0,0) to (3,4) gives 5. The
+                                                ' parts of an intersection are measured apart.
                                                 If tempFeature.ToShape.ToGeometry.Coordinates.Count > 1 Then
                                                     getValue = tempFeature.ToShape.ToGeometry.Length
                                                 End If
@@ -346,25 +347,25 @@ Partial Public Class win_PolygonStat
 
                                                 Dim templayer As New FeatureSet(FeatureType.Polygon)
                                                 templayer.Projection = run.xMap.Projection
-                                                Dim templine As Polygon = New Polygon(coordinates)
+                                                Dim templine As IGeometry = myfeatureProcLayer.Features(f_proc).Intersection(myfeatureLayer.Features(f)).BasicGeometry
 
                                                 Dim tempFeature As IFeature = templayer.AddFeature(templine)
 
                                                 If tempFeature.ToShape.ToGeometry.Coordinates.Count > 1 Then
                                                     ' For polygons, Length is the boundary length of the
-                                                    ' ring built from the intersection coordinates. A 1
-                                                    ' x 1 square gives 4.
+                                                    ' intersection, its parts and holes included. A 1 x 1
+                                                    ' square gives 4.
                                                     getValue = tempFeature.ToShape.ToGeometry.Length
                                                 End If
                                             Else
                                                 Dim templayer As New FeatureSet(FeatureType.Polygon)
                                                 templayer.Projection = run.xMap.Projection
-                                                Dim templine As Polygon = New Polygon(coordinates)
+                                                Dim templine As IGeometry = myfeatureProcLayer.Features(f_proc).Intersection(myfeatureLayer.Features(f)).BasicGeometry
 
                                                 Dim tempFeature As IFeature = templayer.AddFeature(templine)
 
-                                                ' Area of the ring built from the intersection
-                                                ' coordinates. A 1 x 1 square gives 1.
+                                                ' Area of the intersection, its parts and holes
+                                                ' included. A 1 x 1 square gives 1.
                                                 getValue = tempFeature.ToShape.ToGeometry.Area
                                             End If
                                         End If
@@ -458,14 +459,13 @@ Partial Public Class win_PolygonStat
                         Else
                             'if statistic is count, first and last, the value is calculated directly 
                             If cb_ProcessingFunction.SelectedIndex = 4 Then
-                                ' Count includes non-numeric values. First and Last throw when an
-                                ' area has no intersecting features. The Catch below then shows
-                                ' the message, and nothing is copied.
+                                ' Count includes non-numeric values. First and Last give an empty
+                                ' string when an area has no intersecting features.
                                 exportValue = processValue(f_o).Count
                             ElseIf cb_ProcessingFunction.SelectedIndex = 5 Then
-                                exportValue = processValue(f_o).First.ToString
+                                exportValue = If(processValue(f_o).Count > 0, processValue(f_o).First.ToString, "")
                             ElseIf cb_ProcessingFunction.SelectedIndex = 6 Then
-                                exportValue = processValue(f_o).Last.ToString
+                                exportValue = If(processValue(f_o).Count > 0, processValue(f_o).Last.ToString, "")
                             End If
                         End If
                     End If

@@ -65,7 +65,8 @@ Public Class win_ClipLayer
 
                         ' Each source feature is tested against every comparing feature. Because
                         ' of the Exit For, only the first feature it touches is used, and each
-                        ' source feature is copied at most once.
+                        ' source feature is copied at most once. When lines or polygons are cut,
+                        ' each comparing polygon they touch gives its own piece.
                         If fs.Features(k).Intersects(fs2.Features(l)) Then
                             Dim selectedPoint As New DotSpatial.Topology.Point
                             ' Only the first coordinate is taken, so a feature with several points
@@ -118,26 +119,21 @@ Public Class win_ClipLayer
                     For l As Integer = 0 To fs2.Features.Count - 1
 
                         If fs.Features(k).Intersects(fs2.Features(l)) Then
-                            Dim newLineString As New List(Of Coordinate)
+                            Dim newLineString As IGeometry
 
                             ' Cutting happens only when the box is checked and the comparing layer
                             ' is a polygon layer. Otherwise the whole geometry is copied.
                             If chb_Clip.IsChecked = True AndAlso FeatureType2 = "Polygon" Then
-                                ' The intersection's coordinates are put into one list, so a
-                                ' result made of several parts becomes a single line string
-                                ' joining them in order.
-                                newLineString.AddRange(fs.Features(k).Intersection(fs2.Features(l)).Coordinates)
+                                ' The intersection is kept as it is, so a result made of several
+                                ' parts stays a multi-part line.
+                                newLineString = fs.Features(k).Intersection(fs2.Features(l)).BasicGeometry
                             Else
-                                newLineString.AddRange(fs.Features(k).Coordinates)
+                                newLineString = fs.Features(k).BasicGeometry
                             End If
 
-                            ' An empty intersection gives no coordinates and the feature is
-                            ' skipped, but the Exit For below still runs, so no later comparing
-                            ' feature is tried for it.
-                            If newLineString.Count > 0 Then
-                                Dim selectedArea As New LineString(newLineString)
-
-                                Dim newFeature As IFeature = new_Layer.AddFeature(selectedArea)
+                            ' An intersection that is only a point has no length and is skipped.
+                            If newLineString.Length > 0 Then
+                                Dim newFeature As IFeature = new_Layer.AddFeature(newLineString)
 
                                 newFeature.DataRow.BeginEdit()
                                 For i As Integer = 0 To fs.DataTable.Columns.Count - 1
@@ -146,7 +142,7 @@ Public Class win_ClipLayer
                                 newFeature.DataRow.AcceptChanges()
                             End If
 
-                            Exit For
+                            If chb_Clip.IsChecked = False OrElse FeatureType2 <> "Polygon" Then Exit For
 
                         End If
                     Next
@@ -180,21 +176,19 @@ Public Class win_ClipLayer
                     For l As Integer = 0 To fs2.Features.Count - 1
 
                         If fs.Features(k).Intersects(fs2.Features(l)) Then
-                            Dim newArea As New List(Of Coordinate)
+                            Dim newArea As IGeometry
 
                             If chb_Clip.IsChecked = True AndAlso FeatureType2 = "Polygon" Then
-                                ' The coordinates of every ring and part of the intersection go
-                                ' into one list, so the new polygon is always built as a single
-                                ' ring.
-                                newArea.AddRange(fs.Features(k).Intersection(fs2.Features(l)).Coordinates)
+                                ' The intersection is kept as it is, with its holes and parts.
+                                newArea = fs.Features(k).Intersection(fs2.Features(l)).BasicGeometry
                             Else
-                                newArea.AddRange(fs.Features(k).Coordinates)
+                                newArea = fs.Features(k).BasicGeometry
                             End If
 
-                            If newArea.Count > 0 Then
-                                Dim selectedArea As New Polygon(newArea)
-
-                                Dim newFeature As IFeature = new_Layer.AddFeature(selectedArea)
+                            ' An intersection that is only an edge or a point has no area and is
+                            ' skipped.
+                            If newArea.Area > 0 Then
+                                Dim newFeature As IFeature = new_Layer.AddFeature(newArea)
 
                                 newFeature.DataRow.BeginEdit()
                                 For i As Integer = 0 To fs.DataTable.Columns.Count - 1
@@ -203,7 +197,7 @@ Public Class win_ClipLayer
                                 newFeature.DataRow.AcceptChanges()
                             End If
 
-                            Exit For
+                            If chb_Clip.IsChecked = False OrElse FeatureType2 <> "Polygon" Then Exit For
 
                         End If
                     Next
@@ -225,6 +219,7 @@ Public Class win_ClipLayer
             End If
 
         Catch ex As Exception
+            Forms.MessageBox.Show(ex.Message, "Error", Forms.MessageBoxButtons.OK, Forms.MessageBoxIcon.Error)
         End Try
     End Sub
 

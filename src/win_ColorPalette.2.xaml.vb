@@ -12,9 +12,9 @@ Partial Public Class win_ColorPalette
         ' returns pal unchanged, when pal already holds n colours, or resamples it along a 0-to-1
         ' axis with a linear blend per channel. Each call builds new lists, so a caller may modify
         ' the result without affecting later calls. A name that matches no Case leaves pal empty.
-        ' By n, the outcomes are: n = 0 or any negative n returns an empty list for every name.
-        ' For "seq", "div" and "qual" names, n of 1 or 2 matches no branch, so pal stays empty and
-        ' the first read of pal(0) throws; an unknown name with n of 1 or more does the same. That
+        ' By n, the outcomes are: n = 1, n = 0 or any negative n returns an empty list for every
+        ' name. For "seq", "div" and "qual" names, n of 2 matches no branch, so pal stays empty and
+        ' the first read of pal(0) throws; an unknown name with n of 2 or more does the same. That
         ' exception, like any other raised here, is shown in a message box and the function then
         ' returns Nothing. Callers must therefore handle Nothing as well as an empty list.
         Try
@@ -2636,18 +2636,18 @@ Partial Public Class win_ColorPalette
                 ' division is done in Double, so an empty pal yields -1 here rather than an
                 ' exception.
                 diff = 1 / (pal.Count - 1)
-                ' This is the step between requested samples. n is an Integer and "/" divides as
-                ' Double, so n = 0 gives positive infinity. lookUp for i = 0 then becomes NaN,
+                ' This is the step between the n requested samples. n is an Integer and "/" divides
+                ' as Double, so n = 1 gives positive infinity. lookUp for i = 0 then becomes NaN,
                 ' which equals neither 0 nor 1 and fails every range test, so palNew is returned
                 ' empty.
-                Dim diffNew As Double = 1 / n
+                Dim diffNew As Double = 1 / (n - 1)
 
-                ' lookUp runs from 0 to 1 in steps of 1 / n. i = 0 lands on the first end and i =
-                ' n on the last, and both ends are copied rather than blended. A negative n skips
-                ' the loop entirely, and an empty list is returned.
-                For i = 0 To n
+                ' lookUp runs from 0 to 1 in steps of 1 / (n - 1). i = 0 lands on the first end and
+                ' i = n - 1 on the last, and both ends are copied rather than blended. An n below 1
+                ' skips the loop entirely, and an empty list is returned.
+                For i = 0 To n - 1
                     ' This is the position of the sample on the 0-to-1 axis. Example: n = 5 gives
-                    ' 0, 0.2, 0.4, 0.6, 0.8 and 1.
+                    ' 0, 0.25, 0.5, 0.75 and 1.
                     Dim lookUp As Double = diffNew * i
                     ' The first sample is the first defined colour, unchanged. When pal is empty,
                     ' this read throws ArgumentOutOfRangeException, which ends in the error
@@ -2688,7 +2688,7 @@ Partial Public Class win_ColorPalette
                                 ' Linear blend with t = (lookUp - low) / (hi - low). Because t
                                 ' lies between 0 and 1, each channel stays between its two end
                                 ' values and so within the 0 to 255 that Color.FromArgb accepts.
-                                ' Worked example for "gray" with n = 5: lookUp 0.2 falls in
+                                ' Worked example for "gray" with n = 6: lookUp 0.2 falls in
                                 ' segment j = 3, which runs from 0.15789 to 0.21053, between
                                 ' #262626 and #333333. Then t = (0.2 - 0.15789) / 0.05263 = 0.8,
                                 ' and each channel is 38 + (51 - 38) * 0.8 = 48.4. CInt makes that
@@ -2712,7 +2712,7 @@ Partial Public Class win_ColorPalette
                     End If
                 Next
 
-                ' This returns the resampled palette. Example for a 9-colour list with n = 12:
+                ' This returns the resampled palette. Example for a 9-colour list with n = 13:
                 ' diff = 0.125 and diffNew ≈ 0.08333. i = 1 falls in segment 0 with t ≈ 0.667, a
                 ' blend two thirds of the way from the first defined colour to the second.
                 Return palNew

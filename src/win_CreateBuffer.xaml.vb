@@ -48,11 +48,13 @@ Public Class win_CreateBuffer
 
                     For i = 0 To fs.Features.Count - 1
                         Dim Cordinates As New List(Of DotSpatial.Topology.Coordinate)
-                        Cordinates.AddRange(DotSpatial.Data.FeatureExt.Buffer(fs.Features(i), CDbl(txt_BufferDistance.Text)).Coordinates)
+                        Dim bufferShape = DotSpatial.Data.FeatureExt.Buffer(fs.Features(i), CDbl(txt_BufferDistance.Text))
+                        Cordinates.AddRange(bufferShape.Coordinates)
                         ' A feature whose buffer has no coordinates is skipped, so the new layer
                         ' can hold fewer polygons than the source.
                         If Cordinates.Count > 0 Then
-                            Dim buffer = New DotSpatial.Topology.Polygon(Cordinates)
+                            ' The buffer is kept as it is, with its holes and parts.
+                            Dim buffer = bufferShape.BasicGeometry
                             Dim bufferFeature = bufferFeatureSet.AddFeature(buffer)
                             bufferFeature.DataRow.BeginEdit()
                             For j = 0 To fs.DataTable.Columns.Count - 1
@@ -83,7 +85,7 @@ Public Class win_CreateBuffer
                     Dim gf = New NetTopologySuite.Geometries.GeometryFactory(pm, 0)
                     Dim cnvhull = New NetTopologySuite.Algorithm.ConvexHull(X.ToArray, gf)
                     Dim convexhull = cnvhull.GetConvexHull
-                    Dim fst As New DotSpatial.Data.FeatureSet(DotSpatial.Topology.FeatureType.Point)
+                    Dim fst As New DotSpatial.Data.FeatureSet(DotSpatial.Topology.FeatureType.Polygon)
                     fst.Projection = run.xMap.Projection
                     Dim cords As New List(Of DotSpatial.Topology.Coordinate)
                     For j = 0 To convexhull.NumPoints - 1
@@ -119,7 +121,7 @@ Public Class win_CreateBuffer
 
 
         Catch ex As Exception
-
+            System.Windows.Forms.MessageBox.Show(ex.Message, "Error", Forms.MessageBoxButtons.OK, Forms.MessageBoxIcon.Error)
         End Try
 
 

@@ -135,7 +135,7 @@ Partial Public Class win_ExportToKML
             'create save dialog for KML file
             Dim savedialog As SaveFileDialog = New SaveFileDialog With {
                 .Filter = shpFilter,
-                .SupportMultiDottedExtensions = (True & .DefaultExt) = "kml"}
+                .SupportMultiDottedExtensions = True, .DefaultExt = "kml"}
 
             With savedialog
                 .FilterIndex = 1
@@ -146,9 +146,6 @@ Partial Public Class win_ExportToKML
                 .FileName = "Map"
 
                 If .ShowDialog() = Windows.Forms.DialogResult.OK Then
-
-                    'remove file if exists
-                    If File.Exists(.FileName) Then File.Delete(.FileName)
 
                     Dim doc As New System.Text.StringBuilder
                     doc.Append("<?xml version=""1.0"" encoding=""utf-8""?>")
@@ -221,6 +218,9 @@ Partial Public Class win_ExportToKML
 
                     doc.Append("" & vbCrLf & "</Document>")
                     doc.Append("" & vbCrLf & "</kml>")
+
+                    'remove file if exists, once the new content is built
+                    If File.Exists(.FileName) Then File.Delete(.FileName)
 
                     'save doc to the file
                     Dim sw As StreamWriter = New StreamWriter(.FileName, False)
@@ -341,7 +341,7 @@ Partial Public Class win_ExportToKML
                             w = strk1.Width
                         End If
 
-                        doc.Append("" & vbCrLf & "     <width>" & w & "</width>")
+                        doc.Append("" & vbCrLf & "     <width>" & w.ToString.Replace(",", ".") & "</width>")
                         doc.Append("" & vbCrLf & "   </LineStyle>")
                         doc.Append("" & vbCrLf & " </Style>")
                         If cb_Label.SelectedIndex <> -1 Then
@@ -406,7 +406,7 @@ Partial Public Class win_ExportToKML
                         doc.Append("" & vbCrLf & " <Style>")
                         doc.Append("" & vbCrLf & "   <LineStyle>")
                         doc.Append("" & vbCrLf & "     <color>" + String.Format("{0:X2}{1:X2}{2:X2}{3:X2}", Outlinecol.A, Outlinecol.B, Outlinecol.G, Outlinecol.R).ToLower + "</color>")
-                        doc.Append("" & vbCrLf & "     <width>" & LineWidth & "</width>")
+                        doc.Append("" & vbCrLf & "     <width>" & LineWidth.ToString.Replace(",", ".") & "</width>")
                         doc.Append("" & vbCrLf & "   </LineStyle>")
                         doc.Append("" & vbCrLf & "   <PolyStyle>")
                         doc.Append("" & vbCrLf & "     <fill>1</fill>")
@@ -444,53 +444,59 @@ Partial Public Class win_ExportToKML
                             doc.Append("" & vbCrLf & "</ExtendedData>")
                         End If
 
+                        ' The parts of a multipolygon are written as Polygons of one MultiGeometry.
+                        If fs.Features(i).NumGeometries > 1 Then doc.Append("" & vbCrLf & "<MultiGeometry>")
                         doc.Append("" & vbCrLf & "<Polygon>")
-                        ' Any failure while reading this feature's rings, such as a shape that
-                        ' does not convert to a single Polygon, is ignored. The placemark is still
-                        ' written, with an empty Polygon.
+                        ' Any failure while reading this feature's rings ends this layer with its
+                        ' message, and the layer is left out.
                         Try
                             Dim shp As DotSpatial.Data.Shape = fs.Features(i).ToShape
-                            Dim plg As DotSpatial.Topology.Polygon = shp.ToGeometry
+                            For iPart = 0 To shp.ToGeometry.NumGeometries - 1
+                                If iPart > 0 Then doc.Append("" & vbCrLf & "</Polygon>" & vbCrLf & "<Polygon>")
+                                Dim plg As DotSpatial.Topology.Polygon = shp.ToGeometry.GetBasicGeometryN(iPart)
 
-                            'export outer ring
-                            doc.Append("" & vbCrLf & "<outerBoundaryIs>")
-                            doc.Append("" & vbCrLf & "<LinearRing>")
-                            doc.Append("" & vbCrLf & "<coordinates>")
-                            For iCord = 0 To plg.ExteriorRing.Coordinates.Count - 1
-                                ' No altitude is written for ring points. Points are separated by
-                                ' a space and a line break.
-                                doc.Append("" & vbCrLf & plg.ExteriorRing.Coordinates(iCord).X.ToString.Replace(",", ".") & "," & plg.ExteriorRing.Coordinates(iCord).Y.ToString.Replace(",", ".") & " ")
-                            Next
-                            doc.Append("" & vbCrLf & "</coordinates>")
-                            doc.Append("" & vbCrLf & "</LinearRing>")
-                            doc.Append("" & vbCrLf & "</outerBoundaryIs>")
-
-                            'export all holes...
-                            If plg.NumHoles > 0 Then
-                                Dim s As String = ""
-                                For iHole = 0 To plg.NumHoles - 1
-                                    s = ""
-                                    For iCord = 0 To plg.Holes(iHole).Coordinates.Count - 1
-                                        s = s & plg.Holes(iHole).Coordinates(iCord).X.ToString.Replace(",", ".") & "," & plg.Holes(iHole).Coordinates(iCord).Y.ToString.Replace(",", ".") & " " & vbCrLf
-                                    Next
-                                    ' A hole with no coordinates produces no innerBoundaryIs
-                                    ' element.
-                                    If s.Length > 0 Then
-                                        s = s.Substring(0, s.Length - 1)
-                                        doc.Append("" & vbCrLf & "<innerBoundaryIs>")
-                                        doc.Append("" & vbCrLf & "<LinearRing>")
-                                        doc.Append("" & vbCrLf & "<coordinates>")
-                                        doc.Append(s)
-                                        doc.Append("" & vbCrLf & "</coordinates>")
-                                        doc.Append("" & vbCrLf & "</LinearRing>")
-                                        doc.Append("" & vbCrLf & "</innerBoundaryIs>")
-                                    End If
-
+                                'export outer ring
+                                doc.Append("" & vbCrLf & "<outerBoundaryIs>")
+                                doc.Append("" & vbCrLf & "<LinearRing>")
+                                doc.Append("" & vbCrLf & "<coordinates>")
+                                For iCord = 0 To plg.ExteriorRing.Coordinates.Count - 1
+                                    ' No altitude is written for ring points. Points are separated by
+                                    ' a space and a line break.
+                                    doc.Append("" & vbCrLf & plg.ExteriorRing.Coordinates(iCord).X.ToString.Replace(",", ".") & "," & plg.ExteriorRing.Coordinates(iCord).Y.ToString.Replace(",", ".") & " ")
                                 Next
-                            End If
+                                doc.Append("" & vbCrLf & "</coordinates>")
+                                doc.Append("" & vbCrLf & "</LinearRing>")
+                                doc.Append("" & vbCrLf & "</outerBoundaryIs>")
+
+                                'export all holes...
+                                If plg.NumHoles > 0 Then
+                                    Dim s As String = ""
+                                    For iHole = 0 To plg.NumHoles - 1
+                                        s = ""
+                                        For iCord = 0 To plg.Holes(iHole).Coordinates.Count - 1
+                                            s = s & plg.Holes(iHole).Coordinates(iCord).X.ToString.Replace(",", ".") & "," & plg.Holes(iHole).Coordinates(iCord).Y.ToString.Replace(",", ".") & " " & vbCrLf
+                                        Next
+                                        ' A hole with no coordinates produces no innerBoundaryIs
+                                        ' element.
+                                        If s.Length > 0 Then
+                                            s = s.Substring(0, s.Length - 1)
+                                            doc.Append("" & vbCrLf & "<innerBoundaryIs>")
+                                            doc.Append("" & vbCrLf & "<LinearRing>")
+                                            doc.Append("" & vbCrLf & "<coordinates>")
+                                            doc.Append(s)
+                                            doc.Append("" & vbCrLf & "</coordinates>")
+                                            doc.Append("" & vbCrLf & "</LinearRing>")
+                                            doc.Append("" & vbCrLf & "</innerBoundaryIs>")
+                                        End If
+
+                                    Next
+                                End If
+                            Next
                         Catch
+                            Throw
                         End Try
                         doc.Append("" & vbCrLf & "</Polygon>")
+                        If fs.Features(i).NumGeometries > 1 Then doc.Append("" & vbCrLf & "</MultiGeometry>")
                         doc.Append("" & vbCrLf & "</Placemark>")
                     Next
             End Select

@@ -115,18 +115,13 @@ Public Class win_Export_GeoJSON
             ' GeoJSON extension.
             Dim filter As String = "GeoJSON File (*.geojson)|*.geojson|JSON File (*.json)|*.json|Text File (*.txt)|*.txt|All files (*.*)|*.*"
             Dim dialog As SaveFileDialog = New SaveFileDialog() With {.Filter = filter,
-                                                                       .SupportMultiDottedExtensions = True & .DefaultExt = "geojson"}
+                                                                       .SupportMultiDottedExtensions = True, .DefaultExt = "geojson"}
             ' FilterIndex is 1-based, so 1 preselects the GeoJSON filter.
             dialog.FilterIndex = 1
             dialog.OverwritePrompt = True
             dialog.Title = "Export Map"
             dialog.FileName = "Map"
             If dialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                ' The user has already confirmed the overwrite through OverwritePrompt, so the old
-                ' file is removed without asking again.
-                If File.Exists(dialog.FileName) Then
-                    File.Delete(dialog.FileName)
-                End If
                 Dim fsb As New Text.StringBuilder()
                 fsb.Append("{")
                 fsb.Append("""type"" : ""FeatureCollection""," & vbCrLf)
@@ -134,8 +129,12 @@ Public Class win_Export_GeoJSON
 
                 If cb_ExportMode.SelectedIndex = 0 Then
                     '------------ jedna vrstva ----------------
+                    ' The chosen layer is looked up again, as an all-visible export leaves the
+                    ' fields on its last layer.
+                    cb_Layer_SelectionChanged(Nothing, Nothing)
                     Dim export As String = ExportOneLayer()
-                    fsb.Append(export.Substring(0, export.Length - 1))
+                    If IsNothing(export) Then Return
+                    fsb.Append(export.TrimEnd(vbCr))
                 Else
                     'vsetky viditelne vrstvy
 
@@ -179,19 +178,25 @@ Public Class win_Export_GeoJSON
                             '--------------
                             If Not IsNothing(fs) Then
                                 Dim export As String = ExportOneLayer()
+                                If IsNothing(export) Then Return
                                 ' Same trimming as in single-layer mode, so each layer's block
                                 ' ends with a comma that separates it from the next layer.
-                                fsb.Append(export.Substring(0, export.Length - 1))
+                                fsb.Append(export.TrimEnd(vbCr))
                             End If
 
                         End If
                     Next
                 End If
                 ' After the trimming in ExportOneLayer and above, the last character is the comma
-                ' after the final feature.
+                ' after the final feature, or the line break after "[" when none was written.
                 fsb.Remove(fsb.Length - 1, 1) 'odstranenie poslednej ciarky
                 fsb.Append("]}")
 
+                ' The user has already confirmed the overwrite through OverwritePrompt, so the old
+                ' file is removed without asking again, once the new content is built.
+                If File.Exists(dialog.FileName) Then
+                    File.Delete(dialog.FileName)
+                End If
                 ' Append is False, so the file is written from scratch. StreamWriter uses UTF-8
                 ' without a byte order mark by default.
                 Dim sw As New StreamWriter(dialog.FileName, False)
@@ -245,24 +250,24 @@ Public Class win_Export_GeoJSON
                                 For j As Integer = 0 To fs.DataTable.Columns.Count - 1
                                     ' Null fields are left out rather than written as JSON null.
                                     If IsDBNull(fs.Features(i).DataRow(j)) = False Then
-                                        Dim name As String = fs.DataTable.Columns(j).ColumnName
+                                        Dim name As String = fs.DataTable.Columns(j).ColumnName.Replace("\", "\\").Replace("""", "\""")
                                         Dim IsNum As Boolean = False
 
                                         If IsNumeric(fs.Features(i).DataRow(j)) = True Then
-                                            IsNum = False
+                                            IsNum = Not TypeOf fs.Features(i).DataRow(j) Is String And Not TypeOf fs.Features(i).DataRow(j) Is Boolean
                                         End If
 
                                         If IsNum = True Then
-                                            fsb.Append("""" & name + """:" & fs.Features(i).DataRow(j) & ",")
+                                            fsb.Append("""" & name + """:" & Convert.ToString(fs.Features(i).DataRow(j), Globalization.CultureInfo.InvariantCulture) & ",")
                                         Else
-                                            fsb.Append("""" & name + """:""" & fs.Features(i).DataRow(j) & """" & ",")
+                                            fsb.Append("""" & name + """:""" & fs.Features(i).DataRow(j).ToString.Replace("\", "\\").Replace("""", "\""") & """" & ",")
                                         End If
                                     End If
                                 Next
                             End If
-                            ' Drops the comma after the last property before closing the
+                            ' Drops the comma after the last property, if any, before closing the
                             ' properties object.
-                            fsb.Remove(fsb.Length - 1, 1)
+                            If fsb.Chars(fsb.Length - 1) = ","c Then fsb.Remove(fsb.Length - 1, 1)
                             fsb.Append("},")
                         End If
 
@@ -293,7 +298,7 @@ Public Class win_Export_GeoJSON
                                 fsb.Append("""stroke"":""" & String.Format("#{1:X2}{2:X2}{3:X2}", color.A, color.R, color.G, color.B).ToLower() & """,")
                                 ' Opacity is alpha scaled to 0..1 and rounded to two places. For
                                 ' example, A = 128 gives 0.5 and A = 255 gives 1.
-                                fsb.Append("""stroke-opacity"":" & CStr(Math.Round(color.A / 255, 2)) & ",")
+                                fsb.Append("""stroke-opacity"":" & Math.Round(color.A / 255, 2).ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                                 'width
                                 Dim w As LineSymbolizer
                                 Dim mystroke As IStroke
@@ -306,29 +311,29 @@ Public Class win_Export_GeoJSON
                                     Dim myd As SimpleStroke = mystroke
                                     width = myd.Width
                                 End If
-                                fsb.Append("""stroke-width"":" & CStr(width) & ",")
+                                fsb.Append("""stroke-width"":" & width.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                             End If
 
                             '-------atributove vlastnosti--------
                             If chb_AtributeData.IsChecked = True Then
                                 For j As Integer = 0 To fs.DataTable.Columns.Count - 1
                                     If IsDBNull(fs.Features(i).DataRow(j)) = False Then
-                                        Dim name As String = fs.DataTable.Columns(j).ColumnName
+                                        Dim name As String = fs.DataTable.Columns(j).ColumnName.Replace("\", "\\").Replace("""", "\""")
                                         Dim IsNum As Boolean = False
 
                                         If IsNumeric(fs.Features(i).DataRow(j)) = True Then
-                                            IsNum = False
+                                            IsNum = Not TypeOf fs.Features(i).DataRow(j) Is String And Not TypeOf fs.Features(i).DataRow(j) Is Boolean
                                         End If
 
                                         If IsNum = True Then
-                                            fsb.Append("""" & name + """:" & fs.Features(i).DataRow(j) & ",")
+                                            fsb.Append("""" & name + """:" & Convert.ToString(fs.Features(i).DataRow(j), Globalization.CultureInfo.InvariantCulture) & ",")
                                         Else
-                                            fsb.Append("""" & name + """:""" & fs.Features(i).DataRow(j) & """" & ",")
+                                            fsb.Append("""" & name + """:""" & fs.Features(i).DataRow(j).ToString.Replace("\", "\\").Replace("""", "\""") & """" & ",")
                                         End If
                                     End If
                                 Next
                             End If
-                            fsb.Remove(fsb.Length - 1, 1)
+                            If fsb.Chars(fsb.Length - 1) = ","c Then fsb.Remove(fsb.Length - 1, 1)
                             fsb.Append("},")
                         End If
 
@@ -364,72 +369,80 @@ Public Class win_Export_GeoJSON
                                 ' Outline colour and width come from the outline symbolizer, and
                                 ' fill colour from the category.
                                 fsb.Append("""stroke"":""" & String.Format("#{1:X2}{2:X2}{3:X2}", strokecolor.A, strokecolor.R, strokecolor.G, strokecolor.B).ToLower() & """,")
-                                fsb.Append("""stroke-opacity"":" & CStr(Math.Round(strokecolor.A / 255, 2)) & ",")
-                                fsb.Append("""stroke-width"":" & CStr(outline) & ",")
+                                fsb.Append("""stroke-opacity"":" & Math.Round(strokecolor.A / 255, 2).ToString(Globalization.CultureInfo.InvariantCulture) & ",")
+                                fsb.Append("""stroke-width"":" & outline.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                                 fsb.Append("""fill"":""" & String.Format("#{1:X2}{2:X2}{3:X2}", fillcolor.A, fillcolor.R, fillcolor.G, fillcolor.B).ToLower() & """,")
-                                fsb.Append("""fill-opacity"":" & CStr(Math.Round(fillcolor.A / 255, 2)) & ",")
+                                fsb.Append("""fill-opacity"":" & Math.Round(fillcolor.A / 255, 2).ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                             End If
 
                             '---------------atributove vlastnosti---
                             If chb_AtributeData.IsChecked = True Then
                                 For j As Integer = 0 To fs.DataTable.Columns.Count - 1
                                     If IsDBNull(fs.Features(i).DataRow(j)) = False Then
-                                        Dim name As String = fs.DataTable.Columns(j).ColumnName
+                                        Dim name As String = fs.DataTable.Columns(j).ColumnName.Replace("\", "\\").Replace("""", "\""")
                                         Dim IsNum As Boolean = False
                                         If IsNumeric(fs.Features(i).DataRow(j)) = True Then
-                                            IsNum = False
+                                            IsNum = Not TypeOf fs.Features(i).DataRow(j) Is String And Not TypeOf fs.Features(i).DataRow(j) Is Boolean
                                         End If
 
                                         If IsNum = True Then
-                                            fsb.Append("""" & name + """:" & fs.Features(i).DataRow(j) & ",")
+                                            fsb.Append("""" & name + """:" & Convert.ToString(fs.Features(i).DataRow(j), Globalization.CultureInfo.InvariantCulture) & ",")
                                         Else
-                                            fsb.Append("""" & name + """:""" & fs.Features(i).DataRow(j) & """" & ",")
+                                            fsb.Append("""" & name + """:""" & fs.Features(i).DataRow(j).ToString.Replace("\", "\\").Replace("""", "\""") & """" & ",")
                                         End If
                                     End If
                                 Next
                             End If
-                            fsb.Remove(fsb.Length - 1, 1)
+                            If fsb.Chars(fsb.Length - 1) = ","c Then fsb.Remove(fsb.Length - 1, 1)
                             fsb.Append("},")
                         End If
 
                         '----geometria----
-                        fsb.Append("""geometry"":{""type"":""Polygon"",""coordinates"":")
+                        fsb.Append("""geometry"":{""type"":""" & If(fs.Features(i).NumGeometries > 1, "MultiPolygon", "Polygon") & """,""coordinates"":")
                         Try
-                            Dim json As String = ""
                             Dim ts As Shape = fs.Features(i).ToShape()
-                            Dim pol As Polygon = ts.ToGeometry()
-                            For j As Integer = 0 To pol.ExteriorRing.Coordinates.Count - 1
-                                json += "[" & pol.ExteriorRing.Coordinates(j).X.ToString.Replace(",", ".") & "," & pol.ExteriorRing.Coordinates(j).Y.ToString.Replace(",", ".") & "], "
-                            Next
-                            ' Removes the trailing ", " (two characters) and wraps the points as
-                            ' one ring.
-                            json = "[" & json.Substring(0, json.Length - 2) & "]"
-
-                            '-----
-                            Dim jsonholes As String = ""
-                            For j As Integer = 0 To pol.NumHoles - 1
-                                jsonholes += "["
-                                For k As Integer = 0 To pol.Holes(j).Coordinates.Count - 1
-                                    jsonholes += "[" & pol.Holes(j).Coordinates(k).X.ToString.Replace(",", ".") & "," & pol.Holes(j).Coordinates(k).Y.ToString.Replace(",", ".") & "], "
+                            ' A multipolygon's coordinates are an array of its parts' ring arrays.
+                            Dim parts As String = ""
+                            For p As Integer = 0 To ts.ToGeometry().NumGeometries - 1
+                                Dim json As String = ""
+                                Dim pol As Polygon = ts.ToGeometry().GetBasicGeometryN(p)
+                                For j As Integer = 0 To pol.ExteriorRing.Coordinates.Count - 1
+                                    json += "[" & pol.ExteriorRing.Coordinates(j).X.ToString.Replace(",", ".") & "," & pol.ExteriorRing.Coordinates(j).Y.ToString.Replace(",", ".") & "], "
                                 Next
-                                ' Removes the trailing ", " of this hole's last point before
-                                ' closing the hole ring.
-                                jsonholes = jsonholes.Substring(0, jsonholes.Length - 2)
-                                jsonholes &= "], "
+                                ' Removes the trailing ", " (two characters) and wraps the points as
+                                ' one ring.
+                                json = "[" & json.Substring(0, json.Length - 2) & "]"
+
+                                '-----
+                                Dim jsonholes As String = ""
+                                For j As Integer = 0 To pol.NumHoles - 1
+                                    jsonholes += "["
+                                    For k As Integer = 0 To pol.Holes(j).Coordinates.Count - 1
+                                        jsonholes += "[" & pol.Holes(j).Coordinates(k).X.ToString.Replace(",", ".") & "," & pol.Holes(j).Coordinates(k).Y.ToString.Replace(",", ".") & "], "
+                                    Next
+                                    ' Removes the trailing ", " of this hole's last point before
+                                    ' closing the hole ring.
+                                    jsonholes = jsonholes.Substring(0, jsonholes.Length - 2)
+                                    jsonholes &= "], "
+                                Next
+                                If jsonholes.Length > 0 Then
+                                    jsonholes = jsonholes.Substring(0, jsonholes.Length - 2)
+                                    ' A GeoJSON polygon is an array of rings: the exterior first, then
+                                    ' each hole.
+                                    json = "[" & json & ", " & jsonholes & "]"
+                                Else
+                                    json = "[" & json & "]"
+                                End If
+                                parts &= json & ", "
                             Next
-                            If jsonholes.Length > 0 Then
-                                jsonholes = jsonholes.Substring(0, jsonholes.Length - 2)
-                                ' A GeoJSON polygon is an array of rings: the exterior first, then
-                                ' each hole.
-                                json = "[" & json & ", " & jsonholes & "]"
-                            Else
-                                json = "[" & json & "]"
-                            End If
-                            fsb.Append(json)
+                            parts = parts.Substring(0, parts.Length - 2)
+                            fsb.Append(If(ts.ToGeometry().NumGeometries > 1, "[" & parts & "]", parts))
 
 
                         Catch ex As Exception
-
+                            ' A feature whose rings can not be read ends the export with its
+                            ' error, and no file is written.
+                            Throw
                         End Try
                         fsb.Remove(fsb.Length - 1, 1)
                         fsb.Append("]")
@@ -438,8 +451,8 @@ Public Class win_Export_GeoJSON
             End Select
             ' Only the final LF of the last feature's CRLF is removed here. The caller strips the
             ' CR, so the block ends with a bare comma and blocks from several layers join with
-            ' that comma.
-            fsb.Remove(fsb.Length - 1, 1)
+            ' that comma. A layer without features gives an empty block.
+            If fsb.Length > 0 Then fsb.Remove(fsb.Length - 1, 1)
 
             Return fsb.ToString()
             '-------------------

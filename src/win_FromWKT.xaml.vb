@@ -12,10 +12,9 @@ Public Class win_FromWKT
         Call SelectionColumn.Clear()
         Call Globals.ThisAddIn.Application.Selection.copy
         Dim SelectionText = System.Windows.Clipboard.GetText
-        ' Rows are split on carriage returns only. With CR LF line ends, each later row keeps a
-        ' leading line feed, and the last piece is what follows the final row end. That last piece
-        ' is why the loops stop at Count - 2.
-        a = SelectionText.Split(vbCr)
+        ' Rows are split on CR LF line ends. The last piece is what follows the final row end.
+        ' That last piece is why the loops stop at Count - 2.
+        a = SelectionText.Split(New String() {vbCrLf}, StringSplitOptions.None)
         ' The demo cap counts the header and the trailing piece, so the data rows kept are
         ' MaxDemoCount minus 2. For example, a cap of 10 keeps 10 pieces, and the loops below read
         ' pieces 1 to 8.
@@ -105,7 +104,8 @@ Public Class win_FromWKT
                 Exit Sub
             Else
                 For Each L In run.xMap.GetAllLayers
-                    If L.LegendText = txt_LAyerNAme.Text Then
+                    ' The new layers are named with their geometry type's suffix.
+                    If {txt_LAyerNAme.Text & "_point", txt_LAyerNAme.Text & "_line", txt_LAyerNAme.Text & "_polygon"}.Contains(L.LegendText) Then
                         MessageBox.Show("The layer name must be unique", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         txt_LAyerNAme.Focus()
                         txt_LAyerNAme.SelectAll()

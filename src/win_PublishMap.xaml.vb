@@ -67,18 +67,19 @@ Public Class win_PublishMap
     Dim lpolygon As IMapPolygonLayer
 
     Private Sub Button_Click(sender As Object, e As Windows.RoutedEventArgs)
+        Dim culture As System.Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         Try
             Dim ExportFilter = "HTML Document (*.HTML)|*.html"
-            Dim sfd = New SaveFileDialog With {.Filter = ExportFilter, .SupportMultiDottedExtensions = True & .DefaultExt = "html"}
+            Dim sfd = New SaveFileDialog With {.Filter = ExportFilter, .SupportMultiDottedExtensions = True, .DefaultExt = "html"}
             With sfd
                 .FilterIndex = 1
                 .OverwritePrompt = True
                 .Title = "Export Map"
                 .FileName = "Map"
                 If .ShowDialog() = DialogResult.OK Then
-                    If File.Exists(.FileName) Then
-                        File.Delete(.FileName)
-                    End If
+                    ' Numbers in the script take a dot as the decimal separator, whatever the
+                    ' culture.
+                    Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.InvariantCulture
 
                     Dim sb As New StringBuilder
                     sb.AppendLine("<!DOCTYPE html>")
@@ -141,7 +142,7 @@ Public Class win_PublishMap
                             Next
                             If IsNothing(fs) = False Then
                                 Colinterar.Add(LayerName)
-                                sb.AppendLine("var " & LayerName & " = L.layerGroup();")
+                                sb.AppendLine("var " & LayerVariable(LayerName) & " = L.layerGroup();")
                                 For j As Integer = 0 To fs.Features.Count - 1
                                     If run.isRegistered = False Then
                                         If j > run.MaxDemoCount Then
@@ -149,7 +150,7 @@ Public Class win_PublishMap
                                         End If
                                     End If
                                     Dim tmp As String = ""
-                                    tmp = ExportOneLayer(LayerName, j)
+                                    tmp = ExportOneLayer(LayerVariable(LayerName), j)
                                     If tmp <> "" Then
                                         sb.AppendLine(tmp)
                                     End If
@@ -222,7 +223,7 @@ Public Class win_PublishMap
                     sb.AppendLine("layers: [")
                     Dim CosaMap As String = ""
                     For i As Integer = Colinterar.Count - 1 To 0 Step -1
-                        CosaMap &= " " & Colinterar(i) & ", "
+                        CosaMap &= " " & LayerVariable(Colinterar(i)) & ", "
                     Next
                     sb.AppendLine(CosaMap)
                     cosa = ""
@@ -341,7 +342,7 @@ Public Class win_PublishMap
                     cosa = ""
                     sb.AppendLine(" var overlays = {")
                     For i As Integer = Colinterar.Count - 1 To 0 Step -1
-                        sb.AppendLine("""" & Colinterar(i) & """: " & Colinterar(i) & ", ")
+                        sb.AppendLine("""" & Colinterar(i) & """: " & LayerVariable(Colinterar(i)) & ", ")
                     Next
                     sb.Remove(sb.Length - 2, 2)
                     sb.AppendLine("};")
@@ -360,6 +361,9 @@ Public Class win_PublishMap
                     sb.AppendLine("</body>")
                     sb.AppendLine("</html>")
 
+                    If File.Exists(.FileName) Then
+                        File.Delete(.FileName)
+                    End If
                     Dim outfile As New System.IO.StreamWriter(.FileName, False)
                     outfile.Write(sb.ToString)
                     outfile.Flush()
@@ -375,8 +379,18 @@ Public Class win_PublishMap
             End With
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The script variable of a layer: a variable can not start with a digit or hold a hyphen or
+    ''' a dot, so the name takes a prefix and underscores.
+    ''' </summary>
+    Private Function LayerVariable(ByVal LayerName As String) As String
+        Return "layer_" & RegularExpressions.Regex.Replace(LayerName, "\W", "_")
+    End Function
 
     Private Function ExportOneLayer(ByVal LayerName As String, ByVal i As Integer) As String
         Try
@@ -391,7 +405,9 @@ Public Class win_PublishMap
                         Dim FillColorOpacity As Double = Math.Round(FillColor.A / 255, 2)
 
                         Dim LeaPS As PointSymbolizer = lpoint.DrawnStates.Item(i).Category.Symbolizer
-                        Dim ss As SimpleSymbol = LeaPS.Symbols(0)
+                        ' A character or picture symbol has no simple outline, so a plain symbol's
+                        ' outline stands in for it.
+                        Dim ss As SimpleSymbol = If(TryCast(LeaPS.Symbols(0), SimpleSymbol), New SimpleSymbol)
                         Dim stk As Integer = ss.UseOutline
                         Dim ssw As Integer = ss.OutlineWidth
                         Dim OutlineColor As Color = ss.OutlineColor
@@ -461,26 +477,33 @@ Public Class win_PublishMap
                         Dim Coor As String = ""
                         Try
                             Dim geoTmp As Shape = fs.Features.Item(i).ToShape
-                            Dim geoo As Polygon = geoTmp.ToGeometry
+                            ' Each part of a multipolygon is written as its own array of rings.
+                            Dim Parts As String = ""
+                            For p As Integer = 0 To geoTmp.ToGeometry.NumGeometries - 1
+                                Dim geoo As Polygon = geoTmp.ToGeometry.GetBasicGeometryN(p)
+                                Coor = ""
 
-                            For k As Integer = 0 To geoo.ExteriorRing.Coordinates.Count - 1
-                                Coor &= "[" & geoo.ExteriorRing.Coordinates(k).Y & "," & geoo.ExteriorRing.Coordinates(k).X & "], "
-                            Next
-                            Coor = "[" & Coor.Substring(0, Coor.Length - 2) & "]"
-
-                            Dim HolesCoor As String = ""
-                            For i1 As Integer = 0 To geoo.NumHoles - 1
-                                HolesCoor &= "["
-                                For j As Integer = 0 To geoo.Holes(i1).Coordinates.Count - 1
-                                    HolesCoor &= "[" & geoo.Holes(i1).Coordinates(j).Y & "," & geoo.Holes(i1).Coordinates(j).X & "], "
+                                For k As Integer = 0 To geoo.ExteriorRing.Coordinates.Count - 1
+                                    Coor &= "[" & geoo.ExteriorRing.Coordinates(k).Y & "," & geoo.ExteriorRing.Coordinates(k).X & "], "
                                 Next
-                                HolesCoor = HolesCoor.Substring(0, HolesCoor.Length - 2)
-                                HolesCoor &= "], "
+                                Coor = "[" & Coor.Substring(0, Coor.Length - 2) & "]"
+
+                                Dim HolesCoor As String = ""
+                                For i1 As Integer = 0 To geoo.NumHoles - 1
+                                    HolesCoor &= "["
+                                    For j As Integer = 0 To geoo.Holes(i1).Coordinates.Count - 1
+                                        HolesCoor &= "[" & geoo.Holes(i1).Coordinates(j).Y & "," & geoo.Holes(i1).Coordinates(j).X & "], "
+                                    Next
+                                    HolesCoor = HolesCoor.Substring(0, HolesCoor.Length - 2)
+                                    HolesCoor &= "], "
+                                Next
+                                If HolesCoor.Length > 0 Then
+                                    HolesCoor = HolesCoor.Substring(0, HolesCoor.Length - 2)
+                                    Coor &= ", " & HolesCoor
+                                End If
+                                Parts &= If(geoTmp.ToGeometry.NumGeometries > 1, "[" & Coor & "], ", Coor & ", ")
                             Next
-                            If HolesCoor.Length > 0 Then
-                                HolesCoor = HolesCoor.Substring(0, HolesCoor.Length - 2)
-                                Coor &= ", " & HolesCoor
-                            End If
+                            Coor = Parts.Substring(0, Parts.Length - 2)
                         Catch ex As Exception
                             Return ""
                         End Try

@@ -34,7 +34,7 @@ Public Class win_UpdateAtributeTable
 
             Globals.ThisAddIn.Application.Selection.copy()
             Dim Zadanie As String = Windows.Clipboard.GetText()
-            Pole = Zadanie.Split(vbCrLf)
+            Pole = Zadanie.Split(New String() {vbCrLf}, StringSplitOptions.None)
             If run.isRegistered = False Then
                 If Pole.Length > run.MaxDemoCount Then
                     ' Keeps MaxDemoCount + 1 pieces. The data loops never read the first or last
@@ -105,6 +105,9 @@ Public Class win_UpdateAtributeTable
 
                 cb_X.Items.Clear()
                 cb_Y.Items.Clear()
+                cb_GroupingColumn.Items.Clear()
+                cb_GroupingColumn3.Items.Clear()
+                cb_TableColumn.Items.Clear()
                 ' naplni comboboxy pre vyber stpcov pre kordinaty
                 For i As Integer = 0 To SelectionColumn.Count - 1
                     ' Only numeric columns may serve as X, Y or feature index. The key and value
@@ -299,7 +302,7 @@ Public Class win_UpdateAtributeTable
             ' a column created there can be chosen.
             MyWin.ShowDialog()
 
-            NacitajStlpce()
+            If cb_Layer.SelectedIndex <> -1 Then NacitajStlpce()
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -495,12 +498,12 @@ Public Class win_UpdateAtributeTable
                                     fs.Features(central).DataRow(cb_LayerColumn.SelectedItem.ToString) = xListStore.Max
                                 ElseIf cb_ProcessingFunction.SelectedIndex = 2 Then
                                     ' Average and Sum work on Double copies of the gathered
-                                    ' values, each converted through its text form.
+                                    ' values, each converted through its text form. A value
+                                    ' that does not parse is left out.
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
                                     For Each xxx As Object In xListStore
-                                        Double.TryParse(xxx, vx)
-                                        If IsNothing(vx) = False Then
+                                        If Double.TryParse(xxx, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -509,8 +512,7 @@ Public Class win_UpdateAtributeTable
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
                                     For Each xxx As Object In xListStore
-                                        Double.TryParse(xxx, vx)
-                                        If IsNothing(vx) = False Then
+                                        If Double.TryParse(xxx, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -570,8 +572,7 @@ Public Class win_UpdateAtributeTable
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
                                     For Each xxx As Object In xListStore
-                                        Double.TryParse(xxx, vx)
-                                        If IsNothing(vx) = False Then
+                                        If Double.TryParse(xxx, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -580,8 +581,7 @@ Public Class win_UpdateAtributeTable
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
                                     For Each xxx As Object In xListStore
-                                        Double.TryParse(xxx, vx)
-                                        If IsNothing(vx) = False Then
+                                        If Double.TryParse(xxx, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -637,8 +637,7 @@ Public Class win_UpdateAtributeTable
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
                                     For Each xxx As Object In xListStore
-                                        Double.TryParse(xxx, vx)
-                                        If IsNothing(vx) = False Then
+                                        If Double.TryParse(xxx, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -647,8 +646,7 @@ Public Class win_UpdateAtributeTable
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
                                     For Each xxx As Object In xListStore
-                                        Double.TryParse(xxx, vx)
-                                        If IsNothing(vx) = False Then
+                                        If Double.TryParse(xxx, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -727,9 +725,9 @@ Public Class win_UpdateAtributeTable
                                 ' match each other.
                                 Dim tableKey As String = dt.Rows(i).Item(cb_GroupingColumn.SelectedItem).ToString.Replace(vbCrLf, "").Trim
                                 Dim layerKey As String = fs.Features(central).DataRow.Item(cb_GroupingColumn2.SelectedItem).ToString.Replace(vbCrLf, "").Trim
-                                If tableKey = layerKey Then
-                                    ' This mode does not filter DBNull values, so Count includes
-                                    ' rows whose value cell is empty.
+                                ' Rows whose value cell is DBNull are never gathered, as in the
+                                ' other modes.
+                                If tableKey = layerKey And IsDBNull(dt.Rows(i).Item(cb_TableColumn.SelectedItem)) = False Then
                                     xListStore.Add(dt.Rows(i).Item(cb_TableColumn.SelectedItem))
                                 End If
                             Next
@@ -746,8 +744,7 @@ Public Class win_UpdateAtributeTable
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
                                     For Each xxx As Object In xListStore
-                                        Double.TryParse(xxx, vx)
-                                        If IsNothing(vx) = False Then
+                                        If Double.TryParse(xxx, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -756,8 +753,7 @@ Public Class win_UpdateAtributeTable
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
                                     For Each xxx As Object In xListStore
-                                        Double.TryParse(xxx, vx)
-                                        If IsNothing(vx) = False Then
+                                        If Double.TryParse(xxx, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -833,8 +829,9 @@ Public Class win_UpdateAtributeTable
                             For i As Integer = 0 To dt.Rows.Count - 1
                                 ' The index column holds Doubles compared with the zero-based
                                 ' feature position. 3 selects the fourth feature, and a value such
-                                ' as 2.5 matches no feature.
-                                If dt.Rows(i).Item(cb_GroupingColumn3.SelectedItem) = central Then
+                                ' as 2.5 or an empty cell matches no feature. Empty value cells
+                                ' are not gathered.
+                                If IsDBNull(dt.Rows(i).Item(cb_GroupingColumn3.SelectedItem)) = False AndAlso dt.Rows(i).Item(cb_GroupingColumn3.SelectedItem) = central AndAlso IsDBNull(dt.Rows(i).Item(cb_TableColumn.SelectedItem)) = False Then
                                     xListStore.Add(dt.Rows(i).Item(cb_TableColumn.SelectedItem))
                                 End If
 
@@ -852,8 +849,7 @@ Public Class win_UpdateAtributeTable
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
                                     For Each xxx As Object In xListStore
-                                        Double.TryParse(xxx, vx)
-                                        If IsNothing(vx) = False Then
+                                        If Double.TryParse(xxx, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -862,8 +858,7 @@ Public Class win_UpdateAtributeTable
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
                                     For Each xxx As Object In xListStore
-                                        Double.TryParse(xxx, vx)
-                                        If IsNothing(vx) = False Then
+                                        If Double.TryParse(xxx, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -897,7 +892,7 @@ Public Class win_UpdateAtributeTable
             MessageBox.Show("GIS layer atribute table updating was finished.", "Info", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class

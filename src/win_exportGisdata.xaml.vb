@@ -313,7 +313,7 @@ Public Class win_ExportGISData
                                             StrBuilder += fs.Features(row).Centroid.Coordinates(0).Y.ToString.Replace(",", ".") & vbTab
 
                                         ElseIf SelectionColumn(i).Name = "Line$Length" Then
-                                            StrBuilder += fs.Features(row).ToShape.ToGeometry.Length & vbTab
+                                            StrBuilder += fs.Features(row).ToShape.ToGeometry.Length.ToString.Replace(",", ".") & vbTab
 
                                         ElseIf SelectionColumn(i).Name = "Line$String" Then
                                             Dim SB_Poly As String = ""
@@ -325,10 +325,9 @@ Public Class win_ExportGISData
                                         ElseIf SelectionColumn(i).Name = "Line$String_LONG" Then
                                         ElseIf SelectionColumn(i).Name = "Line$WKT" Then
                                             Dim sh As Shape = fs.Features(row).ToShape
-                                            ' Assigning the result of ToGeometry to a LineString
-                                            ' throws InvalidCastException for any other geometry
-                                            ' type, and the Catch below then ends the export.
-                                            Dim ring As LineString = sh.ToGeometry
+                                            ' Any geometry, a multi-part line too, gives its
+                                            ' well-known text.
+                                            Dim ring As IGeometry = sh.ToGeometry
 
                                             StrBuilder += ring.ToString & vbTab
 
@@ -368,7 +367,7 @@ Public Class win_ExportGISData
                                                 StrBuilder += fs.Features(row).Centroid.Coordinates(0).Y.ToString.Replace(",", ".") & vbTab
 
                                             ElseIf SelectionColumn(i).Name = "Line$Length" Then
-                                                StrBuilder += fs.Features(row).ToShape.ToGeometry.Length & vbTab
+                                                StrBuilder += fs.Features(row).ToShape.ToGeometry.Length.ToString.Replace(",", ".") & vbTab
 
                                             ElseIf SelectionColumn(i).Name = "Line$String" Then
                                                 Dim SB_Poly As String = ""
@@ -384,7 +383,7 @@ Public Class win_ExportGISData
 
                                             ElseIf SelectionColumn(i).Name = "Line$WKT" Then
                                                 Dim sh As Shape = fs.Features(row).ToShape
-                                                Dim ring As LineString = sh.ToGeometry
+                                                Dim ring As IGeometry = sh.ToGeometry
 
                                                 StrBuilder += ring.ToString & vbTab
 
@@ -468,10 +467,10 @@ Public Class win_ExportGISData
                                             StrBuilder += fs.Features(row).Centroid.Coordinates(0).Y.ToString.Replace(",", ".") & vbTab
 
                                         ElseIf SelectionColumn(i).Name = "Polygon$Perimeter" Then
-                                            StrBuilder += fs.Features(row).ToShape.ToGeometry.Length & vbTab
+                                            StrBuilder += fs.Features(row).ToShape.ToGeometry.Length.ToString.Replace(",", ".") & vbTab
 
                                         ElseIf SelectionColumn(i).Name = "Polygon$Area" Then
-                                            StrBuilder += fs.Features(row).ToShape.ToGeometry.Area & vbTab
+                                            StrBuilder += fs.Features(row).ToShape.ToGeometry.Area.ToString.Replace(",", ".") & vbTab
 
                                         ElseIf SelectionColumn(i).Name = "Polygon$String" Then
                                             Dim SB_Poly As String = ""
@@ -482,53 +481,63 @@ Public Class win_ExportGISData
                                         ElseIf SelectionColumn(i).Name = "Polygon$String_LONG" Then
                                         ElseIf SelectionColumn(i).Name = "Polygon$WKT" Then
                                             Dim sh As Shape = fs.Features(row).ToShape
-                                            ' Assigning the result of ToGeometry to a Polygon
-                                            ' throws InvalidCastException for any other geometry
-                                            ' type, and the Catch below then ends the export.
-                                            Dim ring As Polygon = sh.ToGeometry
+                                            ' Any geometry, a multipolygon too, gives its
+                                            ' well-known text.
+                                            Dim ring As IGeometry = sh.ToGeometry
 
                                             StrBuilder += ring.ToString & vbTab
 
                                         ElseIf SelectionColumn(i).Name = "Polygon$GeoJSON" Then
-                                            Dim SB_Poly As String = ""
                                             Dim sh As Shape = fs.Features(row).ToShape
-                                            Dim ring As Polygon = sh.ToGeometry
+                                            ' A multipolygon is written with each part as its own
+                                            ' array of rings.
+                                            Dim SB_Parts As String = ""
+                                            For p = 0 To sh.ToGeometry.NumGeometries - 1
+                                                Dim SB_Poly As String = ""
+                                                Dim ring As Polygon = sh.ToGeometry.GetBasicGeometryN(p)
 
-                                            ' Example with exterior (0,0),(1,0),(1,1),(0,0) and
-                                            ' one hole: SB_Poly becomes "[[0,0], [1,0], [1,1],
-                                            ' [0,0]]". The hole follows as a second ring array,
-                                            ' giving {"type":"Polygon","coordinates" : [[[0,0],
-                                            ' ...], [[...]]]}.
-                                            For n = 0 To ring.ExteriorRing.Coordinates.Count - 1
-                                                SB_Poly &= "[" & ring.ExteriorRing.Coordinates(n).X.ToString.Replace(",", ".") & "," & ring.ExteriorRing.Coordinates(n).Y.ToString.Replace(",", ".") & "], "
-                                            Next
-                                            ' Wraps the exterior vertices as the first ring array
-                                            ' after removing the trailing ", ".
-                                            SB_Poly = "[" & SB_Poly.Substring(0, SB_Poly.Length - 2) & "]"
-
-
-                                            Dim SB_HoleCoord As String = ""
-
-                                            For h = 0 To ring.NumHoles - 1
-                                                SB_HoleCoord &= "["
-                                                For n = 0 To ring.Holes(h).Coordinates.Count - 1
-                                                    SB_HoleCoord &= "[" & ring.Holes(h).Coordinates(n).X.ToString.Replace(",", ".") & "," & ring.Holes(h).Coordinates(n).Y.ToString.Replace(",", ".") & "], "
+                                                ' Example with exterior (0,0),(1,0),(1,1),(0,0) and
+                                                ' one hole: SB_Poly becomes "[[0,0], [1,0], [1,1],
+                                                ' [0,0]]". The hole follows as a second ring array,
+                                                ' giving {"type":"Polygon","coordinates" : [[[0,0],
+                                                ' ...], [[...]]]}.
+                                                For n = 0 To ring.ExteriorRing.Coordinates.Count - 1
+                                                    SB_Poly &= "[" & ring.ExteriorRing.Coordinates(n).X.ToString.Replace(",", ".") & "," & ring.ExteriorRing.Coordinates(n).Y.ToString.Replace(",", ".") & "], "
                                                 Next
-                                                ' Removes the ", " after the hole's last vertex
-                                                ' before the ring is closed with "]".
-                                                SB_HoleCoord = SB_HoleCoord.Substring(0, SB_HoleCoord.Length - 2)
-                                                SB_HoleCoord &= "], "
-                                            Next
+                                                ' Wraps the exterior vertices as the first ring array
+                                                ' after removing the trailing ", ".
+                                                SB_Poly = "[" & SB_Poly.Substring(0, SB_Poly.Length - 2) & "]"
 
-                                            ' Runs only when there is at least one hole. The
-                                            ' trailing ", " after the last hole ring is removed,
-                                            ' and the holes follow the exterior ring as further
-                                            ' ring arrays.
-                                            If SB_HoleCoord.Length > 0 Then
-                                                SB_HoleCoord = SB_HoleCoord.Substring(0, SB_HoleCoord.Length - 2)
-                                                SB_Poly &= ", " & SB_HoleCoord
+
+                                                Dim SB_HoleCoord As String = ""
+
+                                                For h = 0 To ring.NumHoles - 1
+                                                    SB_HoleCoord &= "["
+                                                    For n = 0 To ring.Holes(h).Coordinates.Count - 1
+                                                        SB_HoleCoord &= "[" & ring.Holes(h).Coordinates(n).X.ToString.Replace(",", ".") & "," & ring.Holes(h).Coordinates(n).Y.ToString.Replace(",", ".") & "], "
+                                                    Next
+                                                    ' Removes the ", " after the hole's last vertex
+                                                    ' before the ring is closed with "]".
+                                                    SB_HoleCoord = SB_HoleCoord.Substring(0, SB_HoleCoord.Length - 2)
+                                                    SB_HoleCoord &= "], "
+                                                Next
+
+                                                ' Runs only when there is at least one hole. The
+                                                ' trailing ", " after the last hole ring is removed,
+                                                ' and the holes follow the exterior ring as further
+                                                ' ring arrays.
+                                                If SB_HoleCoord.Length > 0 Then
+                                                    SB_HoleCoord = SB_HoleCoord.Substring(0, SB_HoleCoord.Length - 2)
+                                                    SB_Poly &= ", " & SB_HoleCoord
+                                                End If
+                                                SB_Parts &= "[" & SB_Poly & "], "
+                                            Next
+                                            SB_Parts = SB_Parts.Substring(0, SB_Parts.Length - 2)
+                                            If sh.ToGeometry.NumGeometries > 1 Then
+                                                StrBuilder &= "{""type"":""MultiPolygon"",""coordinates"" : [" & SB_Parts & "]}" & vbTab
+                                            Else
+                                                StrBuilder &= "{""type"":""Polygon"",""coordinates"" : " & SB_Parts & "}" & vbTab
                                             End If
-                                            StrBuilder &= "{""type"":""Polygon"",""coordinates"" : [" & SB_Poly & "]}" & vbTab
                                         Else
                                             StrBuilder &= fs.DataTable.Rows(row).Item(i) & vbTab
                                         End If
@@ -550,10 +559,10 @@ Public Class win_ExportGISData
                                                 StrBuilder += fs.Features(row).Centroid.Coordinates(0).Y.ToString.Replace(",", ".") & vbTab
 
                                             ElseIf SelectionColumn(i).Name = "Polygon$Perimeter" Then
-                                                StrBuilder += fs.Features(row).ToShape.ToGeometry.Length & vbTab
+                                                StrBuilder += fs.Features(row).ToShape.ToGeometry.Length.ToString.Replace(",", ".") & vbTab
 
                                             ElseIf SelectionColumn(i).Name = "Polygon$Area" Then
-                                                StrBuilder += fs.Features(row).ToShape.ToGeometry.Area & vbTab
+                                                StrBuilder += fs.Features(row).ToShape.ToGeometry.Area.ToString.Replace(",", ".") & vbTab
 
                                             ElseIf SelectionColumn(i).Name = "Polygon$String" Then
                                                 Dim SB_Poly As String = ""
@@ -567,37 +576,48 @@ Public Class win_ExportGISData
                                                 StrBuilder &= fs.Features(row).Coordinates(n).X.ToString.Replace(",", ".") & vbTab & fs.Features(row).Coordinates(n).Y.ToString.Replace(",", ".") & vbTab
                                             ElseIf SelectionColumn(i).Name = "Polygon$WKT" Then
                                                 Dim sh As Shape = fs.Features(row).ToShape
-                                                Dim ring As Polygon = sh.ToGeometry
+                                                Dim ring As IGeometry = sh.ToGeometry
 
                                                 StrBuilder += ring.ToString & vbTab
 
                                             ElseIf SelectionColumn(i).Name = "Polygon$GeoJSON" Then
-                                                Dim SB_Poly As String = ""
                                                 Dim sh As Shape = fs.Features(row).ToShape
-                                                Dim ring As Polygon = sh.ToGeometry
+                                                ' A multipolygon is written with each part as its own
+                                            ' array of rings.
+                                                Dim SB_Parts As String = ""
+                                                For p = 0 To sh.ToGeometry.NumGeometries - 1
+                                                    Dim SB_Poly As String = ""
+                                                    Dim ring As Polygon = sh.ToGeometry.GetBasicGeometryN(p)
 
-                                                For m = 0 To ring.ExteriorRing.Coordinates.Count - 1
-                                                    SB_Poly &= "[" & ring.ExteriorRing.Coordinates(m).X.ToString.Replace(",", ".") & "," & ring.ExteriorRing.Coordinates(m).Y.ToString.Replace(",", ".") & "], "
-                                                Next
-                                                SB_Poly = "[" & SB_Poly.Substring(0, SB_Poly.Length - 2) & "]"
-
-
-                                                Dim SB_HoleCoord As String = ""
-
-                                                For h = 0 To ring.NumHoles - 1
-                                                    SB_HoleCoord &= "["
-                                                    For m = 0 To ring.Holes(h).Coordinates.Count - 1
-                                                        SB_HoleCoord &= "[" & ring.Holes(h).Coordinates(m).X.ToString.Replace(",", ".") & "," & ring.Holes(h).Coordinates(m).Y.ToString.Replace(",", ".") & "], "
+                                                    For m = 0 To ring.ExteriorRing.Coordinates.Count - 1
+                                                        SB_Poly &= "[" & ring.ExteriorRing.Coordinates(m).X.ToString.Replace(",", ".") & "," & ring.ExteriorRing.Coordinates(m).Y.ToString.Replace(",", ".") & "], "
                                                     Next
-                                                    SB_HoleCoord = SB_HoleCoord.Substring(0, SB_HoleCoord.Length - 2)
-                                                    SB_HoleCoord &= "], "
-                                                Next
+                                                    SB_Poly = "[" & SB_Poly.Substring(0, SB_Poly.Length - 2) & "]"
 
-                                                If SB_HoleCoord.Length > 0 Then
-                                                    SB_HoleCoord = SB_HoleCoord.Substring(0, SB_HoleCoord.Length - 2)
-                                                    SB_Poly &= ", " & SB_HoleCoord
+
+                                                    Dim SB_HoleCoord As String = ""
+
+                                                    For h = 0 To ring.NumHoles - 1
+                                                        SB_HoleCoord &= "["
+                                                        For m = 0 To ring.Holes(h).Coordinates.Count - 1
+                                                            SB_HoleCoord &= "[" & ring.Holes(h).Coordinates(m).X.ToString.Replace(",", ".") & "," & ring.Holes(h).Coordinates(m).Y.ToString.Replace(",", ".") & "], "
+                                                        Next
+                                                        SB_HoleCoord = SB_HoleCoord.Substring(0, SB_HoleCoord.Length - 2)
+                                                        SB_HoleCoord &= "], "
+                                                    Next
+
+                                                    If SB_HoleCoord.Length > 0 Then
+                                                        SB_HoleCoord = SB_HoleCoord.Substring(0, SB_HoleCoord.Length - 2)
+                                                        SB_Poly &= ", " & SB_HoleCoord
+                                                    End If
+                                                    SB_Parts &= "[" & SB_Poly & "], "
+                                                Next
+                                                SB_Parts = SB_Parts.Substring(0, SB_Parts.Length - 2)
+                                                If sh.ToGeometry.NumGeometries > 1 Then
+                                                    StrBuilder &= "{""type"":""MultiPolygon"",""coordinates"" : [" & SB_Parts & "]}" & vbTab
+                                                Else
+                                                    StrBuilder &= "{""type"":""Polygon"",""coordinates"" : " & SB_Parts & "}" & vbTab
                                                 End If
-                                                StrBuilder &= "{""type"":""Polygon"",""coordinates"" : [" & SB_Poly & "]}" & vbTab
                                             Else
                                                 StrBuilder &= fs.DataTable.Rows(row).Item(i) & vbTab
                                             End If
@@ -666,13 +686,13 @@ Public Class win_ExportGISData
                                 If fs.Value(row, col) <> rast.NoDataValue Then
                                     str_Builder = ""
                                     If SelectionColumn(0).IsUsed = True Then
-                                        str_Builder &= fs.CellToProj(New RcIndex(row, col)).X & vbTab
+                                        str_Builder &= fs.CellToProj(New RcIndex(row, col)).X.ToString.Replace(",", ".") & vbTab
                                     End If
                                     If SelectionColumn(1).IsUsed = True Then
-                                        str_Builder &= fs.CellToProj(New RcIndex(row, col)).Y & vbTab
+                                        str_Builder &= fs.CellToProj(New RcIndex(row, col)).Y.ToString.Replace(",", ".") & vbTab
                                     End If
                                     If SelectionColumn(2).IsUsed = True Then
-                                        str_Builder &= fs.Value(row, col) & vbTab
+                                        str_Builder &= fs.Value(row, col).ToString.Replace(",", ".") & vbTab
                                     End If
                                     If SelectionColumn(3).IsUsed = True Then
                                         str_Builder &= row & vbTab

@@ -28,6 +28,7 @@ Namespace DotSpatial.Topology
         ReadOnly Property Coordinates As IList(Of Coordinate)
         ReadOnly Property NumGeometries As Integer
         ReadOnly Property GeometryType As String
+        Function GetBasicGeometryN(index As Integer) As IBasicGeometry
     End Interface
 
     Public Interface IGeometry
@@ -83,6 +84,10 @@ Namespace DotSpatial.Topology
                 Return ToNts().GeometryType
             End Get
         End Property
+        ''' <summary>Part n of a multi-part geometry; a single geometry is its own part 0.</summary>
+        Public Function GetBasicGeometryN(index As Integer) As IBasicGeometry Implements IBasicGeometry.GetBasicGeometryN
+            Return FromNts(ToNts().GetGeometryN(index))
+        End Function
         Public ReadOnly Property Length As Double Implements IGeometry.Length
             Get
                 Return ToNts().Length
