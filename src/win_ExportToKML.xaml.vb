@@ -371,19 +371,26 @@ Partial Public Class win_ExportToKML
                             doc.Append("" & vbCrLf & "</ExtendedData>")
                         End If
 
-                        doc.Append("" & vbCrLf & "<LineString>")
-                        doc.Append("" & vbCrLf & "<extrude>1</extrude>")
-                        doc.Append("" & vbCrLf & "<altitudeMode>clampToGround</altitudeMode>")
-                        doc.Append("" & vbCrLf & "<tessellate>1</tessellate>")
-                        doc.Append("" & vbCrLf & "<coordinates>")
+                        ' The parts of a multi-part line are written as LineStrings of one
+                        ' MultiGeometry.
+                        If fs.Features(i).NumGeometries > 1 Then doc.Append("" & vbCrLf & "<MultiGeometry>")
+                        For iPart = 0 To fs.Features(i).NumGeometries - 1
+                            Dim part As DotSpatial.Topology.IBasicGeometry = fs.Features(i).BasicGeometry.GetBasicGeometryN(iPart)
+                            doc.Append("" & vbCrLf & "<LineString>")
+                            doc.Append("" & vbCrLf & "<extrude>1</extrude>")
+                            doc.Append("" & vbCrLf & "<altitudeMode>clampToGround</altitudeMode>")
+                            doc.Append("" & vbCrLf & "<tessellate>1</tessellate>")
+                            doc.Append("" & vbCrLf & "<coordinates>")
 
-                        For iCord = 0 To fs.Features(i).Coordinates.Count - 1
-                            ' The altitude is always 0, and the line is clamped to the ground by
-                            ' the altitude mode above.
-                            doc.Append("" & vbCrLf & fs.Features(i).Coordinates(iCord).X.ToString.Replace(",", ".") & "," & fs.Features(i).Coordinates(iCord).Y.ToString.Replace(",", ".") & "," & 0)
+                            For iCord = 0 To part.Coordinates.Count - 1
+                                ' The altitude is always 0, and the line is clamped to the ground by
+                                ' the altitude mode above.
+                                doc.Append("" & vbCrLf & part.Coordinates(iCord).X.ToString.Replace(",", ".") & "," & part.Coordinates(iCord).Y.ToString.Replace(",", ".") & "," & 0)
+                            Next
+                            doc.Append("" & vbCrLf & "</coordinates>")
+                            doc.Append("" & vbCrLf & "</LineString>")
                         Next
-                        doc.Append("" & vbCrLf & "</coordinates>")
-                        doc.Append("" & vbCrLf & "</LineString>")
+                        If fs.Features(i).NumGeometries > 1 Then doc.Append("" & vbCrLf & "</MultiGeometry>")
                         doc.Append("" & vbCrLf & "</Placemark>")
                     Next
 

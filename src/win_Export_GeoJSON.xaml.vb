@@ -338,12 +338,19 @@ Public Class win_Export_GeoJSON
                         End If
 
                         '----geometria----
-                        fsb.Append("""geometry"":{""type"":""LineString"",""coordinates"":[")
-                        For j As Integer = 0 To fs.Features.Item(i).Coordinates.Count - 1
-                            fsb.Append("[" & fs.Features.Item(i).Coordinates(j).X.ToString.Replace(",", ".") & "," & fs.Features.Item(i).Coordinates(j).Y.ToString.Replace(",", ".") & "],")
+                        fsb.Append("""geometry"":{""type"":""" & If(fs.Features(i).NumGeometries > 1, "MultiLineString", "LineString") & """,""coordinates"":[")
+                        ' Each part of a multi-part line is written as its own array of points.
+                        For p As Integer = 0 To fs.Features(i).NumGeometries - 1
+                            Dim part As IBasicGeometry = fs.Features(i).BasicGeometry.GetBasicGeometryN(p)
+                            If fs.Features(i).NumGeometries > 1 Then fsb.Append("[")
+                            For j As Integer = 0 To part.Coordinates.Count - 1
+                                fsb.Append("[" & part.Coordinates(j).X.ToString.Replace(",", ".") & "," & part.Coordinates(j).Y.ToString.Replace(",", ".") & "],")
+                            Next
+                            ' Drops the comma after the last coordinate pair.
+                            fsb.Remove(fsb.Length - 1, 1)
+                            If fs.Features(i).NumGeometries > 1 Then fsb.Append("],")
                         Next
-                        ' Drops the comma after the last coordinate pair.
-                        fsb.Remove(fsb.Length - 1, 1)
+                        If fs.Features(i).NumGeometries > 1 Then fsb.Remove(fsb.Length - 1, 1)
                         fsb.Append("]")
                         fsb.Append("}}," & vbCrLf)
                     Next

@@ -429,10 +429,16 @@ Public Class win_PublishMap
                     If IsNothing(lline.DrawnStates.Item(i).Category) = False Then
                         Dim Coor As String = ""
                         Dim CoorTMP As String = ""
-                        For k As Integer = 0 To fs.Features.Item(i).Coordinates.Count - 1
-                            CoorTMP &= "[" & fs.Features.Item(i).Coordinates.Item(k).Y & "," & fs.Features.Item(i).Coordinates.Item(k).X & "], "
+                        ' Each part of a multi-part line is written as its own array of points.
+                        For p As Integer = 0 To fs.Features.Item(i).NumGeometries - 1
+                            Dim part As IBasicGeometry = fs.Features.Item(i).BasicGeometry.GetBasicGeometryN(p)
+                            CoorTMP = ""
+                            For k As Integer = 0 To part.Coordinates.Count - 1
+                                CoorTMP &= "[" & part.Coordinates.Item(k).Y & "," & part.Coordinates.Item(k).X & "], "
+                            Next
+                            Coor &= If(fs.Features.Item(i).NumGeometries > 1, "[" & CoorTMP.Substring(0, CoorTMP.Length - 2) & "], ", CoorTMP)
                         Next
-                        Coor = CoorTMP.Substring(0, CoorTMP.Length - 2)
+                        Coor = Coor.Substring(0, Coor.Length - 2)
 
                         Dim FillColor As Color = lline.DrawnStates.Item(i).Category.GetColor
                         Dim FillColorOpacity As Double = Math.Round(FillColor.A / 255, 2)

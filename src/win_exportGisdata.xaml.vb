@@ -333,15 +333,22 @@ Public Class win_ExportGISData
 
                                         ElseIf SelectionColumn(i).Name = "Line$GeoJSON" Then
                                             Dim SB_Poly As String = ""
-                                            For n = 0 To fs.Features(row).Coordinates.Count - 1
-                                                SB_Poly &= "[" & fs.Features(row).Coordinates(n).X.ToString.Replace(",", ".") & ", " & fs.Features(row).Coordinates(n).Y.ToString.Replace(",", ".") & "], "
+                                            ' Each part of a multi-part line is written as its own
+                                            ' array of points.
+                                            For p = 0 To fs.Features(row).NumGeometries - 1
+                                                Dim SB_Part As String = ""
+                                                Dim part As IBasicGeometry = fs.Features(row).BasicGeometry.GetBasicGeometryN(p)
+                                                For n = 0 To part.Coordinates.Count - 1
+                                                    SB_Part &= "[" & part.Coordinates(n).X.ToString.Replace(",", ".") & ", " & part.Coordinates(n).Y.ToString.Replace(",", ".") & "], "
+                                                Next
+                                                SB_Poly &= If(fs.Features(row).NumGeometries > 1, "[ " & SB_Part.Substring(0, SB_Part.Length - 2) & " ], ", SB_Part)
                                             Next
                                             ' Substring drops the ", " after the last pair. Two
                                             ' vertices (1,2) and (3,4) give "[ [1, 2], [3, 4] ]".
                                             ' A feature with no coordinates makes the length
                                             ' negative, so Substring throws and the Catch ends the
                                             ' whole export.
-                                            StrBuilder &= "{""type"":""LineString"",""coordinates"" : [ " & SB_Poly.Substring(0, SB_Poly.Length - 2) & " ]}" & vbTab
+                                            StrBuilder &= "{""type"":""" & If(fs.Features(row).NumGeometries > 1, "MultiLineString", "LineString") & """,""coordinates"" : [ " & SB_Poly.Substring(0, SB_Poly.Length - 2) & " ]}" & vbTab
                                         Else
                                             StrBuilder &= fs.DataTable.Rows(row).Item(i) & vbTab
                                         End If
@@ -389,10 +396,15 @@ Public Class win_ExportGISData
 
                                             ElseIf SelectionColumn(i).Name = "Line$GeoJSON" Then
                                                 Dim SB_Poly As String = ""
-                                                For m = 0 To fs.Features(row).Coordinates.Count - 1
-                                                    SB_Poly &= "[" & fs.Features(row).Coordinates(m).X.ToString.Replace(",", ".") & ", " & fs.Features(row).Coordinates(m).Y.ToString.Replace(",", ".") & "], "
+                                                For p = 0 To fs.Features(row).NumGeometries - 1
+                                                    Dim SB_Part As String = ""
+                                                    Dim part As IBasicGeometry = fs.Features(row).BasicGeometry.GetBasicGeometryN(p)
+                                                    For m = 0 To part.Coordinates.Count - 1
+                                                        SB_Part &= "[" & part.Coordinates(m).X.ToString.Replace(",", ".") & ", " & part.Coordinates(m).Y.ToString.Replace(",", ".") & "], "
+                                                    Next
+                                                    SB_Poly &= If(fs.Features(row).NumGeometries > 1, "[ " & SB_Part.Substring(0, SB_Part.Length - 2) & " ], ", SB_Part)
                                                 Next
-                                                StrBuilder &= "{""type"":""LineString"",""coordinates"" : [ " & SB_Poly.Substring(0, SB_Poly.Length - 2) & " ]}" & vbTab
+                                                StrBuilder &= "{""type"":""" & If(fs.Features(row).NumGeometries > 1, "MultiLineString", "LineString") & """,""coordinates"" : [ " & SB_Poly.Substring(0, SB_Poly.Length - 2) & " ]}" & vbTab
                                             Else
                                                 StrBuilder &= fs.DataTable.Rows(row).Item(i) & vbTab
                                             End If

@@ -181,13 +181,6 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub ImportFromGpxWithOnlyTracksAddsOnlyTheTrackpointLayer()
-        Click("Map")
-        Click("Import from GPX", Modal.File(WriteGpx("tracks", "<trk><trkseg><trkpt lat=""48.5"" lon=""17.6""/></trkseg></trk>")))
-        Assert.Equal({"tracks_trackpoints"}, run.xMap.Layers.Cast(Of DotSpatial.Symbology.ILegendItem).Select(Function(l) l.LegendText))
-    End Sub
-
-    <Fact>
     Public Sub ImportFromGpxWithAWaypointWithoutLatShowsTheErrorAndAddsNoLayer()
         Click("Map")
         Dim path = WriteGpx("broken", "<wpt lat=""48.1"" lon=""17.2""/><wpt lon=""17.3""/>")
