@@ -294,7 +294,8 @@ Partial Public Class win_PolygonStat
                             Dim coordinates As New List(Of Coordinate)
                             ' The value is taken from the coordinates of the intersection. For a
                             ' point layer, any coordinate means the point falls inside the area.
-                            coordinates.AddRange(myfeatureProcLayer.Features(f_proc).Intersection(myfeatureLayer.Features(f)).Coordinates)
+                            Dim intersection As IFeature = myfeatureProcLayer.Features(f_proc).Intersection(myfeatureLayer.Features(f))
+                            coordinates.AddRange(intersection.Coordinates)
 
 
                             If IsNothing(coordinates) = False Then
@@ -326,7 +327,7 @@ Partial Public Class win_PolygonStat
                                                 ' map units.
                                                 Dim templayer As New FeatureSet(FeatureType.Line)
                                                 templayer.Projection = run.xMap.Projection
-                                                Dim templine As IGeometry = myfeatureProcLayer.Features(f_proc).Intersection(myfeatureLayer.Features(f)).BasicGeometry
+                                                Dim templine As IGeometry = intersection.BasicGeometry
 
                                                 Dim tempFeature As IFeature = templayer.AddFeature(templine)
 
@@ -347,7 +348,7 @@ Partial Public Class win_PolygonStat
 
                                                 Dim templayer As New FeatureSet(FeatureType.Polygon)
                                                 templayer.Projection = run.xMap.Projection
-                                                Dim templine As IGeometry = myfeatureProcLayer.Features(f_proc).Intersection(myfeatureLayer.Features(f)).BasicGeometry
+                                                Dim templine As IGeometry = intersection.BasicGeometry
 
                                                 Dim tempFeature As IFeature = templayer.AddFeature(templine)
 
@@ -360,7 +361,7 @@ Partial Public Class win_PolygonStat
                                             Else
                                                 Dim templayer As New FeatureSet(FeatureType.Polygon)
                                                 templayer.Projection = run.xMap.Projection
-                                                Dim templine As IGeometry = myfeatureProcLayer.Features(f_proc).Intersection(myfeatureLayer.Features(f)).BasicGeometry
+                                                Dim templine As IGeometry = intersection.BasicGeometry
 
                                                 Dim tempFeature As IFeature = templayer.AddFeature(templine)
 
