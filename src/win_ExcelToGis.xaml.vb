@@ -69,16 +69,16 @@ Public Class win_ExcelToGis
                 MessageBox.Show("Select table columns for X and Y coordinates.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
-            If txt_LAyerNAme.Text = "" Then
+            If txt_LayerName.Text = "" Then
                 MessageBox.Show("Layer name can not be empty.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                txt_LAyerNAme.Focus()
+                txt_LayerName.Focus()
                 Exit Sub
             End If
             For Each L In run.xMap.GetAllLayers
-                If L.LegendText = txt_LAyerNAme.Text Then
+                If L.LegendText = txt_LayerName.Text Then
                     MessageBox.Show("The layer name must be unique", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    txt_LAyerNAme.Focus()
-                    txt_LAyerNAme.SelectAll()
+                    txt_LayerName.Focus()
+                    txt_LayerName.SelectAll()
                     Exit Sub
                 End If
             Next
@@ -130,9 +130,9 @@ Public Class win_ExcelToGis
                 End If
             Next
 
-            FSp.Name = txt_LAyerNAme.Text
+            FSp.Name = txt_LayerName.Text
             Dim mpl As DotSpatial.Controls.MapPointLayer = run.xMap.Layers.Add(FSp)
-            mpl.LegendText = txt_LAyerNAme.Text
+            mpl.LegendText = txt_LayerName.Text
             run.xMap.Refresh()
 
             System.Windows.MessageBox.Show("Data export was successful.", "Process Completed", System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Information)

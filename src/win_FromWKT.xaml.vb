@@ -98,17 +98,17 @@ Public Class win_FromWKT
         Try
 
             'kontrola txtLayerName
-            If txt_LAyerNAme.Text = "" Then
+            If txt_LayerName.Text = "" Then
                 MessageBox.Show("Layer name can not be empty.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                txt_LAyerNAme.Focus()
+                txt_LayerName.Focus()
                 Exit Sub
             Else
                 For Each L In run.xMap.GetAllLayers
                     ' The new layers are named with their geometry type's suffix.
-                    If {txt_LAyerNAme.Text & "_point", txt_LAyerNAme.Text & "_line", txt_LAyerNAme.Text & "_polygon"}.Contains(L.LegendText) Then
+                    If {txt_LayerName.Text & "_point", txt_LayerName.Text & "_line", txt_LayerName.Text & "_polygon"}.Contains(L.LegendText) Then
                         MessageBox.Show("The layer name must be unique", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                        txt_LAyerNAme.Focus()
-                        txt_LAyerNAme.SelectAll()
+                        txt_LayerName.Focus()
+                        txt_LayerName.SelectAll()
                         Exit Sub
                     End If
                 Next
@@ -292,19 +292,19 @@ Public Class win_FromWKT
                 Dim mpl As DotSpatial.Controls.MapPointLayer
                 mpl = run.xMap.Layers.Add(FSp)
                 ' The suffix keeps the names of the layers built from one sheet distinct.
-                mpl.LegendText = txt_LAyerNAme.Text & "_point"
+                mpl.LegendText = txt_LayerName.Text & "_point"
                 run.xMap.Refresh()
             End If
             If hasLine = True Then
                 Dim mll As DotSpatial.Controls.MapLineLayer
                 mll = run.xMap.Layers.Add(FSl)
-                mll.LegendText = txt_LAyerNAme.Text & "_line"
+                mll.LegendText = txt_LayerName.Text & "_line"
                 run.xMap.Refresh()
             End If
             If hasPolygon = True Then
                 Dim mal As DotSpatial.Controls.MapPolygonLayer
                 mal = run.xMap.Layers.Add(FSa)
-                mal.LegendText = txt_LAyerNAme.Text & "_polygon"
+                mal.LegendText = txt_LayerName.Text & "_polygon"
                 run.xMap.Refresh()
             End If
 
