@@ -108,7 +108,7 @@ Public Class win_PublishMap
                     sb.AppendLine("<div id='map'></div>")
                     sb.AppendLine("<script>")
 
-                    Dim Colinterar As New List(Of String)
+                    Dim WrittenLayers As New List(Of String)
                     For i As Integer = run.xMap.Layers.Count - 1 To 0 Step -1
                         If run.xMap.Layers(i).IsVisible = True Then
                             fs = Nothing
@@ -141,7 +141,7 @@ Public Class win_PublishMap
                                 End If
                             Next
                             If IsNothing(fs) = False Then
-                                Colinterar.Add(LayerName)
+                                WrittenLayers.Add(LayerName)
                                 sb.AppendLine("var " & LayerVariable(LayerName) & " = L.layerGroup();")
                                 For j As Integer = 0 To fs.Features.Count - 1
                                     If run.isRegistered = False Then
@@ -164,185 +164,185 @@ Public Class win_PublishMap
                         Exit Sub
                     End If
                     sb.AppendLine("var")
-                    Dim cosa As String = ""
+                    Dim TileText As String = ""
                     For Each item In chb_tiles.CheckedItems
                         Select Case item
                             Case "No_Tyle"
-                                cosa &= "No_Tyle = L.tileLayer('')," & vbCrLf
+                                TileText &= "No_Tyle = L.tileLayer('')," & vbCrLf
                             Case "CartoDB_DarkMatter"
-                                cosa &= "CartoDB_DarkMatter = L.tileLayer('http://{s}.basemaps.cartocdn.com/dark_all/{z}/{x}/{y}.png', {attribution: '&copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a> &copy; <a href=""http://cartodb.com/attributions"">CartoDB</a>',subdomains: 'abcd',maxZoom: 19})," & vbCrLf
+                                TileText &= "CartoDB_DarkMatter = L.tileLayer('http://{s}.basemaps.cartocdn.com/dark_all/{z}/{x}/{y}.png', {attribution: '&copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a> &copy; <a href=""http://cartodb.com/attributions"">CartoDB</a>',subdomains: 'abcd',maxZoom: 19})," & vbCrLf
                             Case "CartoDB_Positron"
-                                cosa &= "CartoDB_Positron = L.tileLayer('http://{s}.basemaps.cartocdn.com/light_all/{z}/{x}/{y}.png', {attribution: '&copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a> &copy; <a href=""http://cartodb.com/attributions"">CartoDB</a>',subdomains: 'abcd',maxZoom: 19})," & vbCrLf
+                                TileText &= "CartoDB_Positron = L.tileLayer('http://{s}.basemaps.cartocdn.com/light_all/{z}/{x}/{y}.png', {attribution: '&copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a> &copy; <a href=""http://cartodb.com/attributions"">CartoDB</a>',subdomains: 'abcd',maxZoom: 19})," & vbCrLf
                             Case "Esri_NatGeoWorldMap"
-                                cosa &= "Esri_NatGeoWorldMap = L.tileLayer('http://server.arcgisonline.com/ArcGIS/rest/services/NatGeo_World_Map/MapServer/tile/{z}/{y}/{x}', {attribution: 'Tiles &copy; Esri &mdash; National Geographic, Esri, DeLorme, NAVTEQ, UNEP-WCMC, USGS, NASA, ESA, METI, NRCAN, GEBCO, NOAA, iPC',maxZoom: 16})," & vbCrLf
+                                TileText &= "Esri_NatGeoWorldMap = L.tileLayer('http://server.arcgisonline.com/ArcGIS/rest/services/NatGeo_World_Map/MapServer/tile/{z}/{y}/{x}', {attribution: 'Tiles &copy; Esri &mdash; National Geographic, Esri, DeLorme, NAVTEQ, UNEP-WCMC, USGS, NASA, ESA, METI, NRCAN, GEBCO, NOAA, iPC',maxZoom: 16})," & vbCrLf
                             Case "Esri_OceanBasemap"
-                                cosa &= "Esri_OceanBasemap = L.tileLayer('http://server.arcgisonline.com/ArcGIS/rest/services/Ocean_Basemap/MapServer/tile/{z}/{y}/{x}', {attribution: 'Tiles &copy; Esri &mdash; Sources: GEBCO, NOAA, CHS, OSU, UNH, CSUMB, National Geographic, DeLorme, NAVTEQ, and Esri',maxZoom: 13})," & vbCrLf
+                                TileText &= "Esri_OceanBasemap = L.tileLayer('http://server.arcgisonline.com/ArcGIS/rest/services/Ocean_Basemap/MapServer/tile/{z}/{y}/{x}', {attribution: 'Tiles &copy; Esri &mdash; Sources: GEBCO, NOAA, CHS, OSU, UNH, CSUMB, National Geographic, DeLorme, NAVTEQ, and Esri',maxZoom: 13})," & vbCrLf
                             Case "Esri_WorldImagery"
-                                cosa &= "Esri_WorldImagery = L.tileLayer('http://server.arcgisonline.com/ArcGIS/rest/services/World_Imagery/MapServer/tile/{z}/{y}/{x}', {attribution: 'Tiles &copy; Esri &mdash; Source: Esri, i-cubed, USDA, USGS, AEX, GeoEye, Getmapping, Aerogrid, IGN, IGP, UPR-EGP, and the GIS User Community'})," & vbCrLf
+                                TileText &= "Esri_WorldImagery = L.tileLayer('http://server.arcgisonline.com/ArcGIS/rest/services/World_Imagery/MapServer/tile/{z}/{y}/{x}', {attribution: 'Tiles &copy; Esri &mdash; Source: Esri, i-cubed, USDA, USGS, AEX, GeoEye, Getmapping, Aerogrid, IGN, IGP, UPR-EGP, and the GIS User Community'})," & vbCrLf
                             Case "Esri_WorldShadedRelief"
-                                cosa &= "Esri_WorldShadedRelief = L.tileLayer('http://server.arcgisonline.com/ArcGIS/rest/services/World_Shaded_Relief/MapServer/tile/{z}/{y}/{x}', {attribution: 'Tiles &copy; Esri &mdash; Source: Esri',maxZoom: 13})," & vbCrLf
+                                TileText &= "Esri_WorldShadedRelief = L.tileLayer('http://server.arcgisonline.com/ArcGIS/rest/services/World_Shaded_Relief/MapServer/tile/{z}/{y}/{x}', {attribution: 'Tiles &copy; Esri &mdash; Source: Esri',maxZoom: 13})," & vbCrLf
                             Case "Esri_WorldStreetMap"
-                                cosa &= "Esri_WorldStreetMap = L.tileLayer('http://server.arcgisonline.com/ArcGIS/rest/services/World_Street_Map/MapServer/tile/{z}/{y}/{x}', {attribution: 'Tiles &copy; Esri &mdash; Source: Esri, DeLorme, NAVTEQ, USGS, Intermap, iPC, NRCAN, Esri Japan, METI, Esri China (Hong Kong), Esri (Thailand), TomTom, 2012'})," & vbCrLf
+                                TileText &= "Esri_WorldStreetMap = L.tileLayer('http://server.arcgisonline.com/ArcGIS/rest/services/World_Street_Map/MapServer/tile/{z}/{y}/{x}', {attribution: 'Tiles &copy; Esri &mdash; Source: Esri, DeLorme, NAVTEQ, USGS, Intermap, iPC, NRCAN, Esri Japan, METI, Esri China (Hong Kong), Esri (Thailand), TomTom, 2012'})," & vbCrLf
                             Case "Esri_WorldTerrain"
-                                cosa &= "Esri_WorldTerrain = L.tileLayer('http://server.arcgisonline.com/ArcGIS/rest/services/World_Terrain_Base/MapServer/tile/{z}/{y}/{x}', {attribution: 'Tiles &copy; Esri &mdash; Source: USGS, Esri, TANA, DeLorme, and NPS',maxZoom: 13})," & vbCrLf
+                                TileText &= "Esri_WorldTerrain = L.tileLayer('http://server.arcgisonline.com/ArcGIS/rest/services/World_Terrain_Base/MapServer/tile/{z}/{y}/{x}', {attribution: 'Tiles &copy; Esri &mdash; Source: USGS, Esri, TANA, DeLorme, and NPS',maxZoom: 13})," & vbCrLf
                             Case "Esri_WorldTopoMap"
-                                cosa &= "Esri_WorldTopoMap = L.tileLayer('http://server.arcgisonline.com/ArcGIS/rest/services/World_Topo_Map/MapServer/tile/{z}/{y}/{x}', {attribution: 'Tiles &copy; Esri &mdash; Esri, DeLorme, NAVTEQ, TomTom, Intermap, iPC, USGS, FAO, NPS, NRCAN, GeoBase, Kadaster NL, Ordnance Survey, Esri Japan, METI, Esri China (Hong Kong), and the GIS User Community'})," & vbCrLf
+                                TileText &= "Esri_WorldTopoMap = L.tileLayer('http://server.arcgisonline.com/ArcGIS/rest/services/World_Topo_Map/MapServer/tile/{z}/{y}/{x}', {attribution: 'Tiles &copy; Esri &mdash; Esri, DeLorme, NAVTEQ, TomTom, Intermap, iPC, USGS, FAO, NPS, NRCAN, GeoBase, Kadaster NL, Ordnance Survey, Esri Japan, METI, Esri China (Hong Kong), and the GIS User Community'})," & vbCrLf
                             Case "HikeBike_HikeBike"
-                                cosa &= "HikeBike_HikeBike = L.tileLayer('http://{s}.tiles.wmflabs.org/hikebike/{z}/{x}/{y}.png', {maxZoom: 19,attribution: '&copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>'})," & vbCrLf
+                                TileText &= "HikeBike_HikeBike = L.tileLayer('http://{s}.tiles.wmflabs.org/hikebike/{z}/{x}/{y}.png', {maxZoom: 19,attribution: '&copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>'})," & vbCrLf
                             Case "HikeBike_HillShading"
-                                cosa &= "HikeBike_HillShading = L.tileLayer('http://{s}.tiles.wmflabs.org/hillshading/{z}/{x}/{y}.png', {maxZoom: 15,attribution: '&copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>'})," & vbCrLf
+                                TileText &= "HikeBike_HillShading = L.tileLayer('http://{s}.tiles.wmflabs.org/hillshading/{z}/{x}/{y}.png', {maxZoom: 15,attribution: '&copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>'})," & vbCrLf
                             Case "Hydda_Base"
-                                cosa &= "Hydda_Base = L.tileLayer('http://{s}.tile.openstreetmap.se/hydda/base/{z}/{x}/{y}.png', {maxZoom: 18,attribution: 'Tiles courtesy of <a href=""http://openstreetmap.se/"" target=""_blank"">OpenStreetMap Sweden</a> &mdash; Map data &copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>'})," & vbCrLf
+                                TileText &= "Hydda_Base = L.tileLayer('http://{s}.tile.openstreetmap.se/hydda/base/{z}/{x}/{y}.png', {maxZoom: 18,attribution: 'Tiles courtesy of <a href=""http://openstreetmap.se/"" target=""_blank"">OpenStreetMap Sweden</a> &mdash; Map data &copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>'})," & vbCrLf
                             Case "Hydda_Full"
-                                cosa &= "Hydda_Full = L.tileLayer('http://{s}.tile.openstreetmap.se/hydda/full/{z}/{x}/{y}.png', {maxZoom: 18,attribution: 'Tiles courtesy of <a href=""http://openstreetmap.se/"" target=""_blank"">OpenStreetMap Sweden</a> &mdash; Map data &copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>'})," & vbCrLf
+                                TileText &= "Hydda_Full = L.tileLayer('http://{s}.tile.openstreetmap.se/hydda/full/{z}/{x}/{y}.png', {maxZoom: 18,attribution: 'Tiles courtesy of <a href=""http://openstreetmap.se/"" target=""_blank"">OpenStreetMap Sweden</a> &mdash; Map data &copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>'})," & vbCrLf
                             Case "NASAGIBS_ViirsEarthAtNight2012"
-                                cosa &= "NASAGIBS_ViirsEarthAtNight2012 = L.tileLayer('http://map1.vis.earthdata.nasa.gov/wmts-webmerc/VIIRS_CityLights_2012/default/{time}/{tilematrixset}{maxZoom}/{z}/{y}/{x}.{format}', {attribution: 'Imagery provided by services from the Global Imagery Browse Services (GIBS), operated by the NASA/GSFC/Earth Science Data and Information System (<a href=""https://earthdata.nasa.gov"">ESDIS</a>) with funding provided by NASA/HQ.',bounds: [[-85.0511287776, -179.999999975], [85.0511287776, 179.999999975]],minZoom: 1,maxZoom: 8,format: 'jpg',time: '',tilematrixset: 'GoogleMapsCompatible_Level'})," & vbCrLf
+                                TileText &= "NASAGIBS_ViirsEarthAtNight2012 = L.tileLayer('http://map1.vis.earthdata.nasa.gov/wmts-webmerc/VIIRS_CityLights_2012/default/{time}/{tilematrixset}{maxZoom}/{z}/{y}/{x}.{format}', {attribution: 'Imagery provided by services from the Global Imagery Browse Services (GIBS), operated by the NASA/GSFC/Earth Science Data and Information System (<a href=""https://earthdata.nasa.gov"">ESDIS</a>) with funding provided by NASA/HQ.',bounds: [[-85.0511287776, -179.999999975], [85.0511287776, 179.999999975]],minZoom: 1,maxZoom: 8,format: 'jpg',time: '',tilematrixset: 'GoogleMapsCompatible_Level'})," & vbCrLf
                             Case "OpenMapSurfer_Grayscale"
-                                cosa &= "OpenMapSurfer_Grayscale = L.tileLayer('http://korona.geog.uni-heidelberg.de/tiles/roadsg/x={x}&y={y}&z={z}', {maxZoom: 19,attribution: 'Imagery from <a href=""http://giscience.uni-hd.de/"">GIScience Research Group @ University of Heidelberg</a> &mdash; Map data &copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>'})," & vbCrLf
+                                TileText &= "OpenMapSurfer_Grayscale = L.tileLayer('http://korona.geog.uni-heidelberg.de/tiles/roadsg/x={x}&y={y}&z={z}', {maxZoom: 19,attribution: 'Imagery from <a href=""http://giscience.uni-hd.de/"">GIScience Research Group @ University of Heidelberg</a> &mdash; Map data &copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>'})," & vbCrLf
                             Case "OpenMapSurfer_Roads"
-                                cosa &= "OpenMapSurfer_Roads = L.tileLayer('http://korona.geog.uni-heidelberg.de/tiles/roads/x={x}&y={y}&z={z}', {maxZoom: 20,attribution: 'Imagery from <a href=""http://giscience.uni-hd.de/"">GIScience Research Group @ University of Heidelberg</a> &mdash; Map data &copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>'})," & vbCrLf
+                                TileText &= "OpenMapSurfer_Roads = L.tileLayer('http://korona.geog.uni-heidelberg.de/tiles/roads/x={x}&y={y}&z={z}', {maxZoom: 20,attribution: 'Imagery from <a href=""http://giscience.uni-hd.de/"">GIScience Research Group @ University of Heidelberg</a> &mdash; Map data &copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>'})," & vbCrLf
                             Case "OpenStreetMap_BlackAndWhite"
-                                cosa &= "OpenStreetMap_BlackAndWhite = L.tileLayer('http://{s}.tiles.wmflabs.org/bw-mapnik/{z}/{x}/{y}.png', {maxZoom: 18,attribution: '&copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>'})," & vbCrLf
+                                TileText &= "OpenStreetMap_BlackAndWhite = L.tileLayer('http://{s}.tiles.wmflabs.org/bw-mapnik/{z}/{x}/{y}.png', {maxZoom: 18,attribution: '&copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>'})," & vbCrLf
                             Case "OpenStreetMap_HOT"
-                                cosa &= "OpenStreetMap_HOT = L.tileLayer('http://{s}.tile.openstreetmap.fr/hot/{z}/{x}/{y}.png', {maxZoom: 19,attribution: '&copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>, Tiles courtesy of <a href=""http://hot.openstreetmap.org/"" target=""_blank"">Humanitarian OpenStreetMap Team</a>'})," & vbCrLf
+                                TileText &= "OpenStreetMap_HOT = L.tileLayer('http://{s}.tile.openstreetmap.fr/hot/{z}/{x}/{y}.png', {maxZoom: 19,attribution: '&copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>, Tiles courtesy of <a href=""http://hot.openstreetmap.org/"" target=""_blank"">Humanitarian OpenStreetMap Team</a>'})," & vbCrLf
                             Case "OpenStreetMap_Mapnik"
-                                cosa &= "OpenStreetMap_Mapnik = L.tileLayer('http://{s}.tile.openstreetmap.org/{z}/{x}/{y}.png', {maxZoom: 19,attribution: '&copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>'})," & vbCrLf
+                                TileText &= "OpenStreetMap_Mapnik = L.tileLayer('http://{s}.tile.openstreetmap.org/{z}/{x}/{y}.png', {maxZoom: 19,attribution: '&copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>'})," & vbCrLf
                             Case "OpenTopoMap"
-                                cosa &= "OpenTopoMap = L.tileLayer('http://{s}.tile.opentopomap.org/{z}/{x}/{y}.png', {maxZoom: 17,attribution: 'Map data: &copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>, <a href=""http://viewfinderpanoramas.org"">SRTM</a> | Map style: &copy; <a href=""https://opentopomap.org"">OpenTopoMap</a> (<a href=""https://creativecommons.org/licenses/by-sa/3.0/"">CC-BY-SA</a>)'})," & vbCrLf
+                                TileText &= "OpenTopoMap = L.tileLayer('http://{s}.tile.opentopomap.org/{z}/{x}/{y}.png', {maxZoom: 17,attribution: 'Map data: &copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>, <a href=""http://viewfinderpanoramas.org"">SRTM</a> | Map style: &copy; <a href=""https://opentopomap.org"">OpenTopoMap</a> (<a href=""https://creativecommons.org/licenses/by-sa/3.0/"">CC-BY-SA</a>)'})," & vbCrLf
                             Case "Stamen_Terrain"
-                                cosa &= "Stamen_Terrain = L.tileLayer('http://stamen-tiles-{s}.a.ssl.fastly.net/terrain/{z}/{x}/{y}.{ext}', {attribution: 'Map tiles by <a href=""http://stamen.com"">Stamen Design</a>, <a href=""http://creativecommons.org/licenses/by/3.0"">CC BY 3.0</a> &mdash; Map data &copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>',subdomains: 'abcd',minZoom: 0," & vbTab & "maxZoom: 18," & vbTab & "ext: 'png'})," & vbCrLf
+                                TileText &= "Stamen_Terrain = L.tileLayer('http://stamen-tiles-{s}.a.ssl.fastly.net/terrain/{z}/{x}/{y}.{ext}', {attribution: 'Map tiles by <a href=""http://stamen.com"">Stamen Design</a>, <a href=""http://creativecommons.org/licenses/by/3.0"">CC BY 3.0</a> &mdash; Map data &copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>',subdomains: 'abcd',minZoom: 0," & vbTab & "maxZoom: 18," & vbTab & "ext: 'png'})," & vbCrLf
                             Case "Stamen_Toner"
-                                cosa &= "Stamen_Toner = L.tileLayer('http://stamen-tiles-{s}.a.ssl.fastly.net/toner/{z}/{x}/{y}.{ext}', {attribution: 'Map tiles by <a href=""http://stamen.com"">Stamen Design</a>, <a href=""http://creativecommons.org/licenses/by/3.0"">CC BY 3.0</a> &mdash; Map data &copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>',subdomains: 'abcd',minZoom: 0," & vbTab & "maxZoom: 18," & vbTab & "ext: 'png'})," & vbCrLf
+                                TileText &= "Stamen_Toner = L.tileLayer('http://stamen-tiles-{s}.a.ssl.fastly.net/toner/{z}/{x}/{y}.{ext}', {attribution: 'Map tiles by <a href=""http://stamen.com"">Stamen Design</a>, <a href=""http://creativecommons.org/licenses/by/3.0"">CC BY 3.0</a> &mdash; Map data &copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>',subdomains: 'abcd',minZoom: 0," & vbTab & "maxZoom: 18," & vbTab & "ext: 'png'})," & vbCrLf
                             Case "Stamen_TonerLite"
-                                cosa &= "Stamen_TonerLite = L.tileLayer('http://stamen-tiles-{s}.a.ssl.fastly.net/toner-lite/{z}/{x}/{y}.{ext}', {attribution: 'Map tiles by <a href=""http://stamen.com"">Stamen Design</a>, <a href=""http://creativecommons.org/licenses/by/3.0"">CC BY 3.0</a> &mdash; Map data &copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>',subdomains: 'abcd',minZoom: 0," & vbTab & "maxZoom: 18," & vbTab & "ext: 'png'});" & vbCrLf
+                                TileText &= "Stamen_TonerLite = L.tileLayer('http://stamen-tiles-{s}.a.ssl.fastly.net/toner-lite/{z}/{x}/{y}.{ext}', {attribution: 'Map tiles by <a href=""http://stamen.com"">Stamen Design</a>, <a href=""http://creativecommons.org/licenses/by/3.0"">CC BY 3.0</a> &mdash; Map data &copy; <a href=""http://www.openstreetmap.org/copyright"">OpenStreetMap</a>',subdomains: 'abcd',minZoom: 0," & vbTab & "maxZoom: 18," & vbTab & "ext: 'png'});" & vbCrLf
                         End Select
                     Next
-                    sb.AppendLine(cosa.Substring(0, cosa.Length - 3) & ";")
+                    sb.AppendLine(TileText.Substring(0, TileText.Length - 3) & ";")
                     sb.AppendLine("var map = L.map('map', {")
                     sb.AppendLine("center: [" & run.xMap.MapFrame.ViewExtents.Center.Y & "," & run.xMap.MapFrame.ViewExtents.Center.X & "],zoom: 5,")
                     sb.AppendLine("layers: [")
-                    Dim CosaMap As String = ""
-                    For i As Integer = Colinterar.Count - 1 To 0 Step -1
-                        CosaMap &= " " & LayerVariable(Colinterar(i)) & ", "
+                    Dim MapLayers As String = ""
+                    For i As Integer = WrittenLayers.Count - 1 To 0 Step -1
+                        MapLayers &= " " & LayerVariable(WrittenLayers(i)) & ", "
                     Next
-                    sb.AppendLine(CosaMap)
-                    cosa = ""
+                    sb.AppendLine(MapLayers)
+                    TileText = ""
                     For Each item In chb_tiles.CheckedItems
                         Select Case item
                             Case "No_Tyle"
-                                cosa &= "No_Tyle, "
+                                TileText &= "No_Tyle, "
                             Case "CartoDB_DarkMatter"
-                                cosa &= "CartoDB_DarkMatter, "
+                                TileText &= "CartoDB_DarkMatter, "
                             Case "CartoDB_Positron"
-                                cosa &= "CartoDB_Positron, "
+                                TileText &= "CartoDB_Positron, "
                             Case "Esri_NatGeoWorldMap"
-                                cosa &= "Esri_NatGeoWorldMap, "
+                                TileText &= "Esri_NatGeoWorldMap, "
                             Case "Esri_OceanBasemap"
-                                cosa &= "Esri_OceanBasemap, "
+                                TileText &= "Esri_OceanBasemap, "
                             Case "Esri_WorldImagery"
-                                cosa &= "Esri_WorldImagery, "
+                                TileText &= "Esri_WorldImagery, "
                             Case "Esri_WorldShadedRelief"
-                                cosa &= "Esri_WorldShadedRelief, "
+                                TileText &= "Esri_WorldShadedRelief, "
                             Case "Esri_WorldStreetMap"
-                                cosa &= "Esri_WorldStreetMap, "
+                                TileText &= "Esri_WorldStreetMap, "
                             Case "Esri_WorldTerrain"
-                                cosa &= "Esri_WorldTerrain, "
+                                TileText &= "Esri_WorldTerrain, "
                             Case "Esri_WorldTopoMap"
-                                cosa &= "Esri_WorldTopoMap, "
+                                TileText &= "Esri_WorldTopoMap, "
                             Case "HikeBike_HikeBike"
-                                cosa &= "HikeBike_HikeBike, "
+                                TileText &= "HikeBike_HikeBike, "
                             Case "HikeBike_HillShading"
-                                cosa &= "HikeBike_HillShading, "
+                                TileText &= "HikeBike_HillShading, "
                             Case "Hydda_Base"
-                                cosa &= "Hydda_Base, "
+                                TileText &= "Hydda_Base, "
                             Case "Hydda_Full"
-                                cosa &= "Hydda_Full, "
+                                TileText &= "Hydda_Full, "
                             Case "NASAGIBS_ViirsEarthAtNight2012"
-                                cosa &= "NASAGIBS_ViirsEarthAtNight2012, "
+                                TileText &= "NASAGIBS_ViirsEarthAtNight2012, "
                             Case "OpenMapSurfer_Grayscale"
-                                cosa &= "OpenMapSurfer_Grayscale, "
+                                TileText &= "OpenMapSurfer_Grayscale, "
                             Case "OpenMapSurfer_Roads"
-                                cosa &= "OpenMapSurfer_Roads, "
+                                TileText &= "OpenMapSurfer_Roads, "
                             Case "OpenStreetMap_BlackAndWhite"
-                                cosa &= "OpenStreetMap_BlackAndWhite, "
+                                TileText &= "OpenStreetMap_BlackAndWhite, "
                             Case "OpenStreetMap_HOT"
-                                cosa &= "OpenStreetMap_HOT, "
+                                TileText &= "OpenStreetMap_HOT, "
                             Case "OpenStreetMap_Mapnik"
-                                cosa &= "OpenStreetMap_Mapnik, "
+                                TileText &= "OpenStreetMap_Mapnik, "
                             Case "OpenTopoMap"
-                                cosa &= "OpenTopoMap, "
+                                TileText &= "OpenTopoMap, "
                             Case "Stamen_Terrain"
-                                cosa &= "Stamen_Terrain, "
+                                TileText &= "Stamen_Terrain, "
                             Case "Stamen_Toner"
-                                cosa &= "Stamen_Toner, "
+                                TileText &= "Stamen_Toner, "
                             Case "Stamen_TonerLite"
-                                cosa &= "Stamen_TonerLite, "
+                                TileText &= "Stamen_TonerLite, "
                         End Select
                     Next
-                    cosa = cosa.Substring(0, cosa.Length - 2)
-                    sb.AppendLine(cosa)
+                    TileText = TileText.Substring(0, TileText.Length - 2)
+                    sb.AppendLine(TileText)
                     sb.AppendLine("]});")
-                    cosa = ""
+                    TileText = ""
                     sb.AppendLine("var baseLayers = {")
                     For Each item In chb_tiles.CheckedItems
                         Select Case item
                             Case "No_Tyle"
-                                cosa &= """No Tyle (Empty)"":No_Tyle, "
+                                TileText &= """No Tyle (Empty)"":No_Tyle, "
                             Case "CartoDB_DarkMatter"
-                                cosa &= """CartoDB.DarkMatter"":CartoDB_DarkMatter, "
+                                TileText &= """CartoDB.DarkMatter"":CartoDB_DarkMatter, "
                             Case "CartoDB_Positron"
-                                cosa &= """CartoDB.Positron"":CartoDB_Positron, "
+                                TileText &= """CartoDB.Positron"":CartoDB_Positron, "
                             Case "Esri_NatGeoWorldMap"
-                                cosa &= """Esri.NatGeoWorldMap"":Esri_NatGeoWorldMap, "
+                                TileText &= """Esri.NatGeoWorldMap"":Esri_NatGeoWorldMap, "
                             Case "Esri_OceanBasemap"
-                                cosa &= """Esri.OceanBasemap"":Esri_OceanBasemap, "
+                                TileText &= """Esri.OceanBasemap"":Esri_OceanBasemap, "
                             Case "Esri_WorldImagery"
-                                cosa &= """Esri.WorldImagery"":Esri_WorldImagery, "
+                                TileText &= """Esri.WorldImagery"":Esri_WorldImagery, "
                             Case "Esri_WorldShadedRelief"
-                                cosa &= """Esri.WorldShadedRelief"":Esri_WorldShadedRelief, "
+                                TileText &= """Esri.WorldShadedRelief"":Esri_WorldShadedRelief, "
                             Case "Esri_WorldStreetMap"
-                                cosa &= """Esri.WorldStreetMap"":Esri_WorldStreetMap, "
+                                TileText &= """Esri.WorldStreetMap"":Esri_WorldStreetMap, "
                             Case "Esri_WorldTerrain"
-                                cosa &= """Esri.WorldTerrain"":Esri_WorldTerrain, "
+                                TileText &= """Esri.WorldTerrain"":Esri_WorldTerrain, "
                             Case "Esri_WorldTopoMap"
-                                cosa &= """Esri.WorldTopoMap"":Esri_WorldTopoMap, "
+                                TileText &= """Esri.WorldTopoMap"":Esri_WorldTopoMap, "
                             Case "HikeBike_HikeBike"
-                                cosa &= """HikeBike.HikeBike"":HikeBike_HikeBike, "
+                                TileText &= """HikeBike.HikeBike"":HikeBike_HikeBike, "
                             Case "HikeBike_HillShading"
-                                cosa &= """HikeBike.HillShading"":HikeBike_HillShading, "
+                                TileText &= """HikeBike.HillShading"":HikeBike_HillShading, "
                             Case "Hydda_Base"
-                                cosa &= """Hydda.Base"":Hydda_Base, "
+                                TileText &= """Hydda.Base"":Hydda_Base, "
                             Case "Hydda_Full"
-                                cosa &= """Hydda.Full"":Hydda_Full, "
+                                TileText &= """Hydda.Full"":Hydda_Full, "
                             Case "NASAGIBS_ViirsEarthAtNight2012"
-                                cosa &= """NASAGIBS.ViirsEarthAtNight2012"":NASAGIBS_ViirsEarthAtNight2012, "
+                                TileText &= """NASAGIBS.ViirsEarthAtNight2012"":NASAGIBS_ViirsEarthAtNight2012, "
                             Case "OpenMapSurfer_Grayscale"
-                                cosa &= """OpenMapSurfer.Grayscale"":OpenMapSurfer_Grayscale, "
+                                TileText &= """OpenMapSurfer.Grayscale"":OpenMapSurfer_Grayscale, "
                             Case "OpenMapSurfer_Roads"
-                                cosa &= """OpenMapSurfer.Roads"":OpenMapSurfer_Roads, "
+                                TileText &= """OpenMapSurfer.Roads"":OpenMapSurfer_Roads, "
                             Case "OpenStreetMap_BlackAndWhite"
-                                cosa &= """OpenStreetMap.BlackAndWhite"":OpenStreetMap_BlackAndWhite, "
+                                TileText &= """OpenStreetMap.BlackAndWhite"":OpenStreetMap_BlackAndWhite, "
                             Case "OpenStreetMap_HOT"
-                                cosa &= """OpenStreetMap.HOT"":OpenStreetMap_HOT, "
+                                TileText &= """OpenStreetMap.HOT"":OpenStreetMap_HOT, "
                             Case "OpenStreetMap_Mapnik"
-                                cosa &= """OpenStreetMap.Mapnik"":OpenStreetMap_Mapnik, "
+                                TileText &= """OpenStreetMap.Mapnik"":OpenStreetMap_Mapnik, "
                             Case "OpenTopoMap"
-                                cosa &= """OpenTopoMap"":OpenTopoMap, "
+                                TileText &= """OpenTopoMap"":OpenTopoMap, "
                             Case "Stamen_Terrain"
-                                cosa &= """Stamen.Terrain"":Stamen_Terrain, "
+                                TileText &= """Stamen.Terrain"":Stamen_Terrain, "
                             Case "Stamen_Toner"
-                                cosa &= """Stamen.Toner"":Stamen_Toner, "
+                                TileText &= """Stamen.Toner"":Stamen_Toner, "
                             Case "Stamen_TonerLite"
-                                cosa &= """Stamen.TonerLite"":Stamen_TonerLite, "
+                                TileText &= """Stamen.TonerLite"":Stamen_TonerLite, "
                         End Select
                     Next
-                    cosa = cosa.Substring(0, cosa.Length - 2)
-                    sb.AppendLine(cosa)
+                    TileText = TileText.Substring(0, TileText.Length - 2)
+                    sb.AppendLine(TileText)
                     sb.AppendLine("};")
-                    cosa = ""
+                    TileText = ""
                     sb.AppendLine(" var overlays = {")
-                    For i As Integer = Colinterar.Count - 1 To 0 Step -1
-                        sb.AppendLine("""" & Colinterar(i) & """: " & LayerVariable(Colinterar(i)) & ", ")
+                    For i As Integer = WrittenLayers.Count - 1 To 0 Step -1
+                        sb.AppendLine("""" & WrittenLayers(i) & """: " & LayerVariable(WrittenLayers(i)) & ", ")
                     Next
                     sb.Remove(sb.Length - 2, 2)
                     sb.AppendLine("};")
@@ -394,7 +394,7 @@ Public Class win_PublishMap
 
     Private Function ExportOneLayer(ByVal LayerName As String, ByVal i As Integer) As String
         Try
-            Dim ColorFinal As String = ""
+            Dim FeatureScript As String = ""
             Select Case FeatureType
                 Case "Point"
                     If IsNothing(lpoint.DrawnStates.Item(i).Category) = False Then
@@ -404,24 +404,24 @@ Public Class win_PublishMap
                         Dim FillColor As Color = lpoint.DrawnStates.Item(i).Category.GetColor
                         Dim FillColorOpacity As Double = Math.Round(FillColor.A / 255, 2)
 
-                        Dim LeaPS As PointSymbolizer = lpoint.DrawnStates.Item(i).Category.Symbolizer
+                        Dim CategorySymbolizer As PointSymbolizer = lpoint.DrawnStates.Item(i).Category.Symbolizer
                         ' A character or picture symbol has no simple outline, so a plain symbol's
                         ' outline stands in for it.
-                        Dim ss As SimpleSymbol = If(TryCast(LeaPS.Symbols(0), SimpleSymbol), New SimpleSymbol)
+                        Dim ss As SimpleSymbol = If(TryCast(CategorySymbolizer.Symbols(0), SimpleSymbol), New SimpleSymbol)
                         Dim stk As Integer = ss.UseOutline
                         Dim ssw As Integer = ss.OutlineWidth
                         Dim OutlineColor As Color = ss.OutlineColor
                         Dim StrokeOpacity As Double = Math.Round(OutlineColor.A / 255, 2)
 
-                        ColorFinal = "L.circleMarker(" & Coor & ", {radius: " & pointsize & ", fill:1 , fillOpacity: " & FillColorOpacity & ", fillColor: """ & String.Format("#{0:X2}{1:X2}{2:X2}", FillColor.R, FillColor.G, FillColor.B).ToLower & """, stroke: " & stk & ", color: """ & String.Format("#{0:X2}{1:X2}{2:X2}", OutlineColor.R, OutlineColor.G, OutlineColor.B).ToLower & """, weight: " & ssw & ", opacity: " & StrokeOpacity & "})"
+                        FeatureScript = "L.circleMarker(" & Coor & ", {radius: " & pointsize & ", fill:1 , fillOpacity: " & FillColorOpacity & ", fillColor: """ & String.Format("#{0:X2}{1:X2}{2:X2}", FillColor.R, FillColor.G, FillColor.B).ToLower & """, stroke: " & stk & ", color: """ & String.Format("#{0:X2}{1:X2}{2:X2}", OutlineColor.R, OutlineColor.G, OutlineColor.B).ToLower & """, weight: " & ssw & ", opacity: " & StrokeOpacity & "})"
                         For col As Integer = 0 To fs.DataTable.Columns.Count - 1
                             If fs.DataTable.Columns(col).ColumnName.ToLower = "popup" Then
-                                ColorFinal &= ".bindPopup(""" & HttpUtility.JavaScriptStringEncode(fs.Features.Item(i).DataRow(col).ToString) & """)"
+                                FeatureScript &= ".bindPopup(""" & HttpUtility.JavaScriptStringEncode(fs.Features.Item(i).DataRow(col).ToString) & """)"
                                 Exit For
                             End If
                         Next
-                        ColorFinal &= ".addTo(" & LayerName & ");"
-                        Return ColorFinal
+                        FeatureScript &= ".addTo(" & LayerName & ");"
+                        Return FeatureScript
                     Else
                         Return ""
                     End If
@@ -444,8 +444,8 @@ Public Class win_PublishMap
                         Dim FillColorOpacity As Double = Math.Round(FillColor.A / 255, 2)
 
                         Dim LineDashStyle As String = ""
-                        Dim LeaPS As LineSymbolizer = lline.DrawnStates.Item(i).Category.Symbolizer
-                        Dim ss As IStroke = LeaPS.Strokes(0)
+                        Dim CategorySymbolizer As LineSymbolizer = lline.DrawnStates.Item(i).Category.Symbolizer
+                        Dim ss As IStroke = CategorySymbolizer.Strokes(0)
                         Dim ssw As Double = 1
                         If ss.StrokeStyle = StrokeStyle.Simple Then
                             Dim sms As SimpleStroke = ss
@@ -466,15 +466,15 @@ Public Class win_PublishMap
                             End Select
                         End If
 
-                        ColorFinal = "L.polyline([" & Coor & "], {fill:0 , opacity: " & FillColorOpacity & ", color: """ & String.Format("#{0:X2}{1:X2}{2:X2}", FillColor.R, FillColor.G, FillColor.B).ToLower & """, dashArray: """ & LineDashStyle & """, weight: " & ssw & "})"
+                        FeatureScript = "L.polyline([" & Coor & "], {fill:0 , opacity: " & FillColorOpacity & ", color: """ & String.Format("#{0:X2}{1:X2}{2:X2}", FillColor.R, FillColor.G, FillColor.B).ToLower & """, dashArray: """ & LineDashStyle & """, weight: " & ssw & "})"
                         For col As Integer = 0 To fs.DataTable.Columns.Count - 1
                             If fs.DataTable.Columns(col).ColumnName.ToLower = "popup" Then
-                                ColorFinal &= ".bindPopup(""" & HttpUtility.JavaScriptStringEncode(fs.Features.Item(i).DataRow(col).ToString) & """)"
+                                FeatureScript &= ".bindPopup(""" & HttpUtility.JavaScriptStringEncode(fs.Features.Item(i).DataRow(col).ToString) & """)"
                                 Exit For
                             End If
                         Next
-                        ColorFinal &= ".addTo(" & LayerName & ");"
-                        Return ColorFinal
+                        FeatureScript &= ".addTo(" & LayerName & ");"
+                        Return FeatureScript
                     Else
                         Return ""
                     End If
@@ -518,9 +518,9 @@ Public Class win_PublishMap
                         Dim FillColorOpacity As Double = Math.Round(FillColor.A / 255, 2)
 
                         Dim LineDashStyle As String = ""
-                        Dim LeaPS As PolygonSymbolizer = lpolygon.DrawnStates.Item(i).Category.Symbolizer
-                        Dim ss As IStroke = LeaPS.OutlineSymbolizer.Strokes(0)
-                        Dim ssw As Integer = LeaPS.GetOutlineWidth
+                        Dim CategorySymbolizer As PolygonSymbolizer = lpolygon.DrawnStates.Item(i).Category.Symbolizer
+                        Dim ss As IStroke = CategorySymbolizer.OutlineSymbolizer.Strokes(0)
+                        Dim ssw As Integer = CategorySymbolizer.GetOutlineWidth
                         If ss.StrokeStyle = StrokeStyle.Simple Then
                             Dim sms As SimpleStroke = ss
                             Select Case sms.DashStyle
@@ -539,17 +539,17 @@ Public Class win_PublishMap
                             End Select
                         End If
 
-                        Dim CosaColor As Color = LeaPS.OutlineSymbolizer.GetFillColor
-                        Dim CosaOpa As Double = Math.Round(CosaColor.A / 255, 2)
-                        ColorFinal = "L.polygon([" & Coor & "], {stroke:1, opacity: " & CosaOpa & ", color: """ & String.Format("#{0:X2}{1:X2}{2:X2}", CosaColor.R, CosaColor.G, CosaColor.B).ToLower & """, weight: " & ssw & ", fill:1, fillColor: """ & String.Format("#{0:X2}{1:X2}{2:X2}", FillColor.R, FillColor.G, FillColor.B).ToLower & """, fillOpacity: " & FillColorOpacity & "})"
+                        Dim OutlineColor As Color = CategorySymbolizer.OutlineSymbolizer.GetFillColor
+                        Dim OutlineOpacity As Double = Math.Round(OutlineColor.A / 255, 2)
+                        FeatureScript = "L.polygon([" & Coor & "], {stroke:1, opacity: " & OutlineOpacity & ", color: """ & String.Format("#{0:X2}{1:X2}{2:X2}", OutlineColor.R, OutlineColor.G, OutlineColor.B).ToLower & """, weight: " & ssw & ", fill:1, fillColor: """ & String.Format("#{0:X2}{1:X2}{2:X2}", FillColor.R, FillColor.G, FillColor.B).ToLower & """, fillOpacity: " & FillColorOpacity & "})"
                         For col As Integer = 0 To fs.DataTable.Columns.Count - 1
                             If fs.DataTable.Columns(col).ColumnName.ToLower = "popup" Then
-                                ColorFinal &= ".bindPopup(""" & HttpUtility.JavaScriptStringEncode(fs.Features.Item(i).DataRow(col).ToString) & """)"
+                                FeatureScript &= ".bindPopup(""" & HttpUtility.JavaScriptStringEncode(fs.Features.Item(i).DataRow(col).ToString) & """)"
                                 Exit For
                             End If
                         Next
-                        ColorFinal &= ".addTo(" & LayerName & ");"
-                        Return ColorFinal
+                        FeatureScript &= ".addTo(" & LayerName & ");"
+                        Return FeatureScript
                     Else
                         Return ""
                     End If
