@@ -502,8 +502,8 @@ Public Class win_UpdateAtributeTable
                                     ' that does not parse is left out.
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
-                                    For Each xxx As Object In xListStore
-                                        If Double.TryParse(xxx, vx) Then
+                                    For Each value As Object In xListStore
+                                        If Double.TryParse(value, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -511,8 +511,8 @@ Public Class win_UpdateAtributeTable
                                 ElseIf cb_ProcessingFunction.SelectedIndex = 3 Then
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
-                                    For Each xxx As Object In xListStore
-                                        If Double.TryParse(xxx, vx) Then
+                                    For Each value As Object In xListStore
+                                        If Double.TryParse(value, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -571,8 +571,8 @@ Public Class win_UpdateAtributeTable
                                 ElseIf cb_ProcessingFunction.SelectedIndex = 2 Then
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
-                                    For Each xxx As Object In xListStore
-                                        If Double.TryParse(xxx, vx) Then
+                                    For Each value As Object In xListStore
+                                        If Double.TryParse(value, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -580,8 +580,8 @@ Public Class win_UpdateAtributeTable
                                 ElseIf cb_ProcessingFunction.SelectedIndex = 3 Then
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
-                                    For Each xxx As Object In xListStore
-                                        If Double.TryParse(xxx, vx) Then
+                                    For Each value As Object In xListStore
+                                        If Double.TryParse(value, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -636,8 +636,8 @@ Public Class win_UpdateAtributeTable
                                 ElseIf cb_ProcessingFunction.SelectedIndex = 2 Then
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
-                                    For Each xxx As Object In xListStore
-                                        If Double.TryParse(xxx, vx) Then
+                                    For Each value As Object In xListStore
+                                        If Double.TryParse(value, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -645,8 +645,8 @@ Public Class win_UpdateAtributeTable
                                 ElseIf cb_ProcessingFunction.SelectedIndex = 3 Then
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
-                                    For Each xxx As Object In xListStore
-                                        If Double.TryParse(xxx, vx) Then
+                                    For Each value As Object In xListStore
+                                        If Double.TryParse(value, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -743,8 +743,8 @@ Public Class win_UpdateAtributeTable
                                 ElseIf cb_ProcessingFunction.SelectedIndex = 2 Then
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
-                                    For Each xxx As Object In xListStore
-                                        If Double.TryParse(xxx, vx) Then
+                                    For Each value As Object In xListStore
+                                        If Double.TryParse(value, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -752,8 +752,8 @@ Public Class win_UpdateAtributeTable
                                 ElseIf cb_ProcessingFunction.SelectedIndex = 3 Then
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
-                                    For Each xxx As Object In xListStore
-                                        If Double.TryParse(xxx, vx) Then
+                                    For Each value As Object In xListStore
+                                        If Double.TryParse(value, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -848,8 +848,8 @@ Public Class win_UpdateAtributeTable
                                 ElseIf cb_ProcessingFunction.SelectedIndex = 2 Then
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
-                                    For Each xxx As Object In xListStore
-                                        If Double.TryParse(xxx, vx) Then
+                                    For Each value As Object In xListStore
+                                        If Double.TryParse(value, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
@@ -857,8 +857,8 @@ Public Class win_UpdateAtributeTable
                                 ElseIf cb_ProcessingFunction.SelectedIndex = 3 Then
                                     Dim temp As New List(Of Double)
                                     Dim vx As Double
-                                    For Each xxx As Object In xListStore
-                                        If Double.TryParse(xxx, vx) Then
+                                    For Each value As Object In xListStore
+                                        If Double.TryParse(value, vx) Then
                                             temp.Add(vx)
                                         End If
                                     Next
