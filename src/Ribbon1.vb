@@ -24,7 +24,7 @@ Public Class Ribbon1
                             tempFound = True
                             ctp.DockPosition = MsoCTPDockPosition.msoCTPDockPositionRight
                             ctp.Visible = True
-                            ' The jobs act on the map and legend of the workbook shown last.
+                            ' The buttons act on the map and legend of the workbook shown last.
                             run.conMap = ctp.Control
                             run.xMap = run.conMap.Map1
                             run.xLeg = run.xMap.Legend
@@ -336,11 +336,11 @@ Public Class Ribbon1
             ' Every selected feature layer is saved, each through its own dialog.
             Dim tempLayer() As DotSpatial.Controls.IMapFeatureLayer = run.xMap.GetFeatureLayers
             For x = 0 To tempLayer.Count - 1
-                If CType(tempLayer(x), DotSpatial.Symbology.ILegendItem).IsSelected = True Then
+                If tempLayer(x).IsSelected = True Then
                     ' This inner handler reports a failure for one layer and moves on to the next
                     ' selected layer.
                     Try
-                        Dim tempFS As DotSpatial.Data.IFeatureSet = CType(tempLayer(x), DotSpatial.Symbology.IFeatureLayer).DataSet
+                        Dim tempFS As DotSpatial.Data.IFeatureSet = tempLayer(x).DataSet
                         Dim sDialog As New SaveFileDialog
                         ' In VB a Nothing filename also compares equal to "", so a layer never
                         ' saved to disk opens the dialog without a suggested folder or name.
@@ -476,7 +476,7 @@ Public Class Ribbon1
                     ' as its legend text.
                     tempFS.Name = System.IO.Path.GetFileNameWithoutExtension(x.FileName) & "_waypoints"
                     Dim tempLayer As DotSpatial.Controls.MapPointLayer = run.xMap.Layers.Add(tempFS)
-                    CType(tempLayer, DotSpatial.Symbology.LegendItem).LegendText = CType(tempFS, DotSpatial.Data.DataSet).Name
+                    tempLayer.LegendText = tempFS.Name
                 End If
 
                 ' Waypoints are added to the map before tracks are read. If reading tracks fails,
@@ -530,7 +530,7 @@ Public Class Ribbon1
                     Next
                     tempFS.Name = System.IO.Path.GetFileNameWithoutExtension(x.FileName) & "_trackpoints"
                     Dim tempLayer As DotSpatial.Controls.MapPointLayer = run.xMap.Layers.Add(tempFS)
-                    CType(tempLayer, DotSpatial.Symbology.LegendItem).LegendText = CType(tempFS, DotSpatial.Data.DataSet).Name
+                    tempLayer.LegendText = tempFS.Name
                 End If
             End If
 
