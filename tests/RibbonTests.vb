@@ -1,7 +1,7 @@
 Imports PRIRIVAN
 
-''' <summary>The ribbon's jobs that run here, clicked in the host as a user clicks them.</summary>
-Public Class JobTests
+''' <summary>The ribbon's buttons that run here, clicked in the host as a user clicks them.</summary>
+Public Class RibbonTests
     Implements IDisposable
 
     Private ReadOnly Host As New Host.HostWindow
@@ -71,7 +71,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub MapAndLegendOfAnEarlierWorkbookBecomeTheOnesTheJobsUse()
+    Public Sub MapAndLegendOfAnEarlierWorkbookBecomeTheOnesTheButtonsUse()
         Click("Map")
         Dim first = run.conMap
         Host.Application.ActiveWorkbook.Name = "Book2"
