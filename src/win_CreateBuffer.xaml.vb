@@ -92,14 +92,14 @@ Public Class win_CreateBuffer
                         cords.Add(New DotSpatial.Topology.Coordinate(convexhull.Coordinates(j).X, convexhull.Coordinates(j).Y))
                     Next
                     Dim konv As New DotSpatial.Topology.Polygon(cords)
-                    Dim feat = fst.AddFeature(konv)
+                    fst.AddFeature(konv)
 
 
                     Dim Cordinates As New List(Of DotSpatial.Topology.Coordinate)
                     Cordinates.AddRange(DotSpatial.Data.FeatureExt.Buffer(fst.Features(0), CDbl(txt_BufferDistance.Text)).Coordinates)
                     If Cordinates.Count > 0 Then
                         Dim b As New DotSpatial.Topology.Polygon(Cordinates)
-                        Dim k = bufferFeatureSet.AddFeature(b)
+                        bufferFeatureSet.AddFeature(b)
 
                     End If
 
@@ -180,8 +180,6 @@ Public Class win_CreateBuffer
 
         Try
             If firstLoad = False Then
-                Dim List_layer As New List(Of String)
-                Dim myLayer As DotSpatial.Controls.IMapLayer = Nothing
 
                 For Each pointLayer As DotSpatial.Controls.IMapPointLayer In run.xMap.GetPointLayers
                     If pointLayer.LegendText.ToString = cb_Layer.SelectedItem.ToString Then

@@ -70,7 +70,6 @@ Partial Public Class win_ExportToKML
             ' The guard ignores selection changes made while the list is filled during the first
             ' load.
             If firstLoad = False Then
-                Dim l As DotSpatial.Controls.IMapLayer = Nothing
                 ' Layers are matched by legend text, not by index, because the list is sorted.
                 ' With duplicate names, the first layer of each type wins.
                 For Each lpointtmp As DotSpatial.Controls.IMapPointLayer In run.xMap.GetPointLayers

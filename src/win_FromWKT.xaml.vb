@@ -2,7 +2,6 @@ Imports System.Windows.Threading
 
 Public Class win_FromWKT
     Dim SelectionColumn As New List(Of DataClass.DataColumnDefinition)
-    Dim SelectedData As String
 
     Dim a() As String
     Dim firstLoad As Boolean = True

@@ -238,7 +238,6 @@ Partial Public Class win_PolygonStat
                 End If
             Next
 
-            Dim countPass As Integer = 0
             Dim countFail As Integer = 0
 
             For f As Integer = 0 To myfeatureLayer.Features.Count - 1

@@ -13,7 +13,6 @@ Public Class win_UpdateAtributeTable
     ''' cb_TableColumn.SelectedIndex.
     ''' </summary>
     Dim SelectionColumn As New List(Of DataClass.DataColumnDefinition)
-    Dim SelectedData As String
     ''' <summary>
     ''' Clipboard text split into rows. Index 0 holds the headers.
     ''' </summary>
@@ -201,7 +200,6 @@ Public Class win_UpdateAtributeTable
     ''' </summary>
     Private Sub NacitajStlpce()
         Try
-            Dim LayerTemp As IMapLayer = Nothing
             For Each pl As IMapPointLayer In xMap.GetPointLayers
                 If pl.LegendText.ToString = cb_Layer.SelectedItem.ToString Then
                     cb_LayerColumn.Items.Clear()
