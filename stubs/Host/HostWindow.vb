@@ -18,7 +18,7 @@ Public Class HostWindow
         Height = 700
         Sheet.Dock = DockStyle.Fill
         Sheet.ColumnCount = 26
-        For c = 0 To 25
+        For c = 0 To Sheet.ColumnCount - 1
             Sheet.Columns(c).HeaderText = ChrW(AscW("A"c) + c)
             Sheet.Columns(c).SortMode = DataGridViewColumnSortMode.NotSortable
         Next
