@@ -300,12 +300,12 @@ Public Class win_Export_GeoJSON
                                 ' example, A = 128 gives 0.5 and A = 255 gives 1.
                                 fsb.Append("""stroke-opacity"":" & Math.Round(color.A / 255, 2).ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                                 'width
-                                Dim w As LineSymbolizer
+                                Dim sym As LineSymbolizer
                                 Dim mystroke As IStroke
-                                w = lline.DrawnStates(i).Category.Symbolizer
+                                sym = lline.DrawnStates(i).Category.Symbolizer
                                 ' Only the first stroke is read. A stroke that is not Simple keeps
                                 ' the default width of 1.
-                                mystroke = w.Strokes(0)
+                                mystroke = sym.Strokes(0)
                                 Dim width As Double = 1
                                 If mystroke.StrokeStyle = StrokeStyle.Simple Then
                                     Dim myd As SimpleStroke = mystroke

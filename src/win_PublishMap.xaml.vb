@@ -486,19 +486,19 @@ Public Class win_PublishMap
                             ' Each part of a multipolygon is written as its own array of rings.
                             Dim Parts As String = ""
                             For p As Integer = 0 To geoTmp.ToGeometry.NumGeometries - 1
-                                Dim geoo As Polygon = geoTmp.ToGeometry.GetBasicGeometryN(p)
+                                Dim PolygonPart As Polygon = geoTmp.ToGeometry.GetBasicGeometryN(p)
                                 Coor = ""
 
-                                For k As Integer = 0 To geoo.ExteriorRing.Coordinates.Count - 1
-                                    Coor &= "[" & geoo.ExteriorRing.Coordinates(k).Y & "," & geoo.ExteriorRing.Coordinates(k).X & "], "
+                                For k As Integer = 0 To PolygonPart.ExteriorRing.Coordinates.Count - 1
+                                    Coor &= "[" & PolygonPart.ExteriorRing.Coordinates(k).Y & "," & PolygonPart.ExteriorRing.Coordinates(k).X & "], "
                                 Next
                                 Coor = "[" & Coor.Substring(0, Coor.Length - 2) & "]"
 
                                 Dim HolesCoor As String = ""
-                                For i1 As Integer = 0 To geoo.NumHoles - 1
+                                For i1 As Integer = 0 To PolygonPart.NumHoles - 1
                                     HolesCoor &= "["
-                                    For j As Integer = 0 To geoo.Holes(i1).Coordinates.Count - 1
-                                        HolesCoor &= "[" & geoo.Holes(i1).Coordinates(j).Y & "," & geoo.Holes(i1).Coordinates(j).X & "], "
+                                    For j As Integer = 0 To PolygonPart.Holes(i1).Coordinates.Count - 1
+                                        HolesCoor &= "[" & PolygonPart.Holes(i1).Coordinates(j).Y & "," & PolygonPart.Holes(i1).Coordinates(j).X & "], "
                                     Next
                                     HolesCoor = HolesCoor.Substring(0, HolesCoor.Length - 2)
                                     HolesCoor &= "], "
